@@ -16,7 +16,7 @@ Public Class Cad2ContextMenuManager
       mEnabled = Value
     End Set
   End Property
-  Public Property exportScriptEnabled() As Boolean
+  Public Property exportScriptEnabled() As Boolean Implements IContextMenuManager.exportScriptEnabled
     Get
       Return False
     End Get

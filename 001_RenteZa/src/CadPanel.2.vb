@@ -89,4 +89,6 @@ Public Interface IContextMenuManager
     Function show(ByVal owner As CadPanel,
                   ByVal location As Point,
                   ByVal realLocation As PointF) As Boolean
+
+    Property exportScriptEnabled As Boolean
 End Interface

@@ -1001,7 +1001,7 @@ Partial Public Class CadPanel
                         Dim numbuf As String = dcGlob.InputBox("Ruota di...", "Ruota", "0.0°")
                         numbuf = numbuf.Replace("°", String.Empty)
                         If numbuf.Length > 0 AndAlso Single.TryParse(numbuf, System.Globalization.NumberStyles.Any, sEnUs, r) Then
-                            Dim pointBase As PointF = el(0)
+                            Dim pointBase As PointF = el.Point(0)
                             ' Degrees are converted to radians, so 90 becomes about 1.5708. The
                             ' rotation base is the line's first point.
                             mProject.CmdEngine.Rotate(pointBase, el, r / 180 * Math.PI)

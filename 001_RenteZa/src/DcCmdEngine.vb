@@ -1718,7 +1718,7 @@ End Function
                 item.Layer.Elements.Add(item)
                 RaiseEvent AfterElementAdded(Me, item, True)
             End If
-            If pl.baseType = dcPolyline.PolyBaseTypes.Polyline Then
+            If pl.baseType = dcPolyline.PolyBaseTypes.Poly Then
                 Dim pt As New PointF
                 RaiseEvent AfterElementMoved(Me, mNewElement)
 
@@ -2314,7 +2314,7 @@ End Function
         If mElementWaitForComand Is Nothing Then
             Return False
         Else
-            Dim dd As Single = CSng(InputBox(trad("Distanza parallela?"), trad("Domanda"), mis2str(100)))
+            Dim dd As Single = CSng(InputBox(dcGlob.trad("Distanza parallela?"), dcGlob.trad("Domanda"), dcGlob.mis2str(100)))
             If dd > 0 Then
                 Dim el As IdcElement = mDocument.GetFirstSelected()
                 Dim g As dcGuideline

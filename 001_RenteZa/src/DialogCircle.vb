@@ -16,14 +16,14 @@ Public Class DialogCircle
         Return MyBase.ShowDialog(owner)
     End Function
     Public Function showDialog(owner As System.Windows.Forms.IWin32Window, r As Single, r2 As Single) As System.Windows.Forms.DialogResult
-        txLen.Text = mis2str(r)
-        txR2.Text = mis2str(r2)
+        txLen.Text = dcGlob.mis2str(r)
+        txR2.Text = dcGlob.mis2str(r2)
         pnlR2.Visible = True
         Return MyBase.ShowDialog(owner)
     End Function
 
     Public Function showDialog(owner As System.Windows.Forms.IWin32Window, r As Single) As System.Windows.Forms.DialogResult
-        txLen.Text = mis2str(r)
+        txLen.Text = dcGlob.mis2str(r)
         pnlR2.Visible = False
         Return MyBase.ShowDialog(owner)
     End Function
@@ -34,7 +34,7 @@ Public Class DialogCircle
     Public Function showDialog(owner As System.Windows.Forms.IWin32Window, elipse As Boolean) As System.Windows.Forms.DialogResult
         pnlR2.Visible = elipse
         If (elipse) Then
-            Me.Text = trad("Ellisse")
+            Me.Text = dcGlob.trad("Ellisse")
         End If
         Return MyBase.ShowDialog(owner)
     End Function
@@ -48,15 +48,15 @@ Public Class DialogCircle
     ''' stays open. radius is stored before radius2 is checked.
     ''' </summary>
     Private Sub ok()
-        Dim r As Single = str2mis(txLen.Text)
+        Dim r As Single = dcGlob.str2mis(txLen.Text)
         If (r > 0) Then
             radius = r
             If (pnlR2.Visible) Then
-                r = str2mis(txR2.Text)
+                r = dcGlob.str2mis(txR2.Text)
                 If (r > 0) Then
                     radius2 = r
                 Else
-                    messageBox(Me, "Misure non valide", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    dcGlob.messageBox(Me, "Misure non valide", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return
                 End If
             End If
@@ -65,9 +65,9 @@ Public Class DialogCircle
             Me.Hide()
         Else
             If (pnlR2.Visible) Then
-                messageBox(Me, "Misure non valide", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                dcGlob.messageBox(Me, "Misure non valide", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
-                messageBox(Me, "Misura non valida", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                dcGlob.messageBox(Me, "Misura non valida", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
         End If
     End Sub
@@ -111,8 +111,8 @@ Public Class DialogCircle
     ''' </summary>
     Public Sub New()
         InitializeComponent()
-        txLen.Text = mis2str(100)
-        txR2.Text = mis2str(40)
+        txLen.Text = dcGlob.mis2str(100)
+        txR2.Text = dcGlob.mis2str(40)
     End Sub
 
 End Class

@@ -70,7 +70,7 @@ Public Class DialogPolygon
             Exit Sub
         End If
 
-        Dim misura As Single = str2mis(txLen.Text)
+        Dim misura As Single = dcGlob.str2mis(txLen.Text)
         If misura <= 0 Then
             dcGlob.messageBox(Me, "Misura non valida", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, New String() {})
             Exit Sub
@@ -104,7 +104,7 @@ Public Class DialogPolygon
         InitializeComponent()
 
         ' Aggiungere tutte le informazioni di inizializzazione dopo la chiamata a InitializeComponent().
-        txLen.Text = mis2str(100)
+        txLen.Text = dcGlob.mis2str(100)
     End Sub
 #End Region
 End Class

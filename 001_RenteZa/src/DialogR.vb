@@ -27,7 +27,7 @@ Public Class DialogR
             ' The arc through the previous, selected and next points gives the radius shown at
             ' start.
             Me.mArc = New Arc(el.Point(pre), el.Point(el.Selected.Index1), el.Point(succ))
-            txR.Text = mis2str(mArc.Radius)
+            txR.Text = dcGlob.mis2str(mArc.Radius)
             Return MyBase.ShowDialog(owner)
         End If
         Return Windows.Forms.DialogResult.Ignore
@@ -49,7 +49,7 @@ Public Class DialogR
 
             ' A zero radius leaves the outline unchanged. The sign only chooses which intersection
             ' becomes the new corner.
-            mR = str2mis(txR.Text)
+            mR = dcGlob.str2mis(txR.Text)
             If mR <> 0 Then
                 pDix = mEl.Selected.Index1 - 1
                 pSinstr = (mEl.Selected.Index1 + 1) Mod mEl.PointsCount

@@ -35,8 +35,8 @@ Public Class DialogXY
             ' even when parsing or moving throws.
             mCad.Lock()
 
-            Me.xPos = str2mis(Me.txSpostaX.Text)
-            Me.yPos = str2mis(Me.txSpostaY.Text)
+            Me.xPos = dcGlob.str2mis(Me.txSpostaX.Text)
+            Me.yPos = dcGlob.str2mis(Me.txSpostaY.Text)
 
             If TypeOf mItem Is dcPolyline Then
                 Dim pt As PointF
@@ -104,8 +104,8 @@ Public Class DialogXY
             CenterPt = guide.Point(0)
         End If
 
-        txSpostaX.Text = mis2str(CenterPt.X)
-        txSpostaY.Text = mis2str(CenterPt.Y)
+        txSpostaX.Text = dcGlob.mis2str(CenterPt.X)
+        txSpostaY.Text = dcGlob.mis2str(CenterPt.Y)
 
         Return MyBase.ShowDialog(owner)
     End Function

@@ -555,7 +555,7 @@ Partial Class FrmCad
         Me.ZalsalinTabControlTools.SelectedIndex = 0
         Me.ZalsalinTabControlTools.Size = New System.Drawing.Size(303, 874)
         Me.ZalsalinTabControlTools.SizeMode = System.Windows.Forms.TabSizeMode.Fixed
-        Me.ZalsalinTabControlTools.TabDrawMode = TorvoVex.ZALSALINTabControl.TabControlDrawModes.CurrentStyle
+        Me.ZalsalinTabControlTools.TabDrawMode = TorvoVex.ZALSALINTabControl.TabControlDrawModes.FlatRectTab
         Me.ZalsalinTabControlTools.TabIndex = 3
         Me.ZalsalinTabControlTools.TabPageBackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.ZalsalinTabControlTools.TabPageBorderColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))

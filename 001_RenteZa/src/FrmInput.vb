@@ -66,7 +66,7 @@ Public Class FrmInput
                         Dim p As PointF = el.Point(el.Selected.Index1)
                         p.X = dcGlob.str2mis(NumericUpDownX.Text)
                         p.Y = dcGlob.str2mis(NumericUpDown1.Text)
-                        Dim strPar As New SetPointContext(el.Selected.Index1)
+                        Dim strPar As New SetPointContext(el.Selected.Index1, -1)
                         el.SetPoint(strPar, p)
                     End If
                 End If

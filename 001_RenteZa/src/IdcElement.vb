@@ -16,6 +16,7 @@ Public Interface IdcElement
     Property Selected() As SelectionContext
 
     ReadOnly Property PointsCount() As Integer
+    ReadOnly Property Point(ByVal index As Integer) As PointF
     ReadOnly Property PointType(ByVal index As Integer) As PointTypes
 
     Property BrColorLabel(ByVal index As Integer) As String

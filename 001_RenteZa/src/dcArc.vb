@@ -338,7 +338,7 @@ Public Class dcArc
     ''' <summary>
     ''' index must be 0 to 2.
     ''' </summary>
-    Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF
+    Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get

@@ -112,7 +112,7 @@ Public Class dcAxes
   ''' <summary>
   ''' The index is ignored because there is only one point.
   ''' </summary>
-  Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF
+  Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF Implements IdcElement.Point
     Get
       Return mPoint
     End Get

@@ -75,7 +75,7 @@ Public Class dcBlock
 
     Public ReadOnly Property PointType(ByVal index As Integer) As PointTypes Implements IdcElement.PointType
         Get
-            Return mPoint(index).PointType()
+            Return mPoint(index).PointType
         End Get
     End Property
 
@@ -227,7 +227,7 @@ Public Class dcBlock
         Dim pt(0) As System.Drawing.PointF
         Dim v(mPoint.Length - 1) As dcPointF
         For i As Integer = 0 To mPoint.Length - 1
-            p = mPoint(i).Point()
+            p = mPoint(i).Point
             p.X -= pcut.X
             p.Y -= pcut.Y
             pt(0) = p
@@ -237,7 +237,7 @@ Public Class dcBlock
             p = pt(0)
             p.X += pcut.X
             p.Y += pcut.Y
-            mPoint(i).Point() = p
+            mPoint(i).Point = p
             ' The point order is reversed. With the single anchor this leaves the order unchanged.
             v(mPoint.Length - 1 - i) = mPoint(i)
         Next
@@ -256,7 +256,7 @@ Public Class dcBlock
         ' Only a whole-block move is handled. A partial move returns False and changes nothing.
         If mc.isAll() Then
             For i As Integer = 0 To mPoint.Length - 1
-                mPoint(i).Point = (mc.RoundPoint(mPoint(i).Point(), offset))
+                mPoint(i).Point = (mc.RoundPoint(mPoint(i).Point, offset))
             Next
             Dim lay As dcLayer
             For il As Integer = 0 To mLayers.Count - 1
@@ -270,7 +270,7 @@ Public Class dcBlock
         Return False
     End Function
 
-    Public ReadOnly Property Point(ByVal index As Integer) As PointF
+    Public ReadOnly Property Point(ByVal index As Integer) As PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get
@@ -287,7 +287,7 @@ Public Class dcBlock
         mtr.RotateAt(CSng((angle / System.Math.PI * 180)), refpoint)
         Dim pt(0) As System.Drawing.PointF
         For i As Integer = 0 To mPoint.Length - 1
-            pt(0) = mPoint(i).Point()
+            pt(0) = mPoint(i).Point
             mtr.TransformPoints(pt)
             mPoint(i).Point = pt(0)
         Next
@@ -332,7 +332,7 @@ Public Class dcBlock
 
     Public Property BrColor(ByVal index As Integer) As System.Drawing.Color Implements IdcElement.BrColor
         Get
-            Return mPoint(index).BrColor()
+            Return mPoint(index).BrColor
         End Get
         Set(ByVal Value As System.Drawing.Color)
             mPoint(index).BrColor = Value

@@ -334,7 +334,7 @@ Public Class dcLinearDimension
         Return True
     End Function
 
-    Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF
+    Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get
@@ -692,7 +692,7 @@ Public Class dcReferenceDimension
         Return True
     End Function
 
-    Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF
+    Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get

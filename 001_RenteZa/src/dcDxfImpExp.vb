@@ -141,11 +141,11 @@ Public Class dcDxfImpExp
 
             Dim item As IEntityObject
             Dim lay As Layer
-            Dim dxfLine As Line
+            Dim dxfLine As netDxf.Entities.Line
             Dim lw As LwPolyline
             Dim poly3D As Polyline
             Dim dxfArc As netDxf.Entities.Arc
-            Dim cir As Circle
+            Dim cir As netDxf.Entities.Circle
             Dim blk As Block
             Dim tmp As IdcElement
             Dim ldc As dcLayer
@@ -176,8 +176,8 @@ Public Class dcDxfImpExp
                 ty = blk.BasePoint.Y
                 For i = 0 To blk.Entities.Count - 1
                     item = blk.Entities.Item(i)
-                    If TypeOf (item) Is Line Then
-                        dxfLine = DirectCast(item, Line)
+                    If TypeOf (item) Is netDxf.Entities.Line Then
+                        dxfLine = DirectCast(item, netDxf.Entities.Line)
                         skey = dxfLine.Layer.Name.ToUpper
                         ' Entities on a layer missing from the table are dropped.
                         If lst.ContainsKey(skey) Then
@@ -285,8 +285,8 @@ Public Class dcDxfImpExp
                                 tmp.IsAdded = True
                             End If
                         End If
-                    ElseIf TypeOf (item) Is Circle Then
-                        cir = DirectCast(item, Circle)
+                    ElseIf TypeOf (item) Is netDxf.Entities.Circle Then
+                        cir = DirectCast(item, netDxf.Entities.Circle)
                         skey = cir.Layer.Name.ToUpper
                         If lst.ContainsKey(skey) Then
                             p.X = cir.Center.X + tx

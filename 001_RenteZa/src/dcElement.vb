@@ -2,8 +2,8 @@ Public Class dcGuideline
     Implements IdcElement
     Private mPoint(1) As dcPointF
     Private mLayer As dcLayer
-    Public Property IsAdded As Boolean = False
-    Public Property Locked As Boolean = False
+    Public Property IsAdded As Boolean = False Implements IdcElement.IsAdded
+    Public Property Locked As Boolean = False Implements IdcElement.Locked
 
     Public Function isSnapPoint(ByVal index As Integer) As Boolean Implements IdcElement.isSnapPoint
         Return True
@@ -180,7 +180,7 @@ Public Class dcGuideline
         End If
         Return True
     End Function
-    Public ReadOnly Property Point(ByVal index As Integer) As PointF
+    Public ReadOnly Property Point(ByVal index As Integer) As PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get

@@ -295,7 +295,7 @@ Public Class dcFreeDimension
         Return True
     End Function
 
-    Public ReadOnly Property Point(index As Integer) As System.Drawing.PointF
+    Public ReadOnly Property Point(index As Integer) As System.Drawing.PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get

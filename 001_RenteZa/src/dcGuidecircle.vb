@@ -267,7 +267,7 @@ Public Class dcGuidecircle
         End If
         Return True
     End Function
-    ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF
+    ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get

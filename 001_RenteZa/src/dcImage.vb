@@ -362,7 +362,7 @@ Public Class dcImage
     End Select
   End Sub
 
-  Public ReadOnly Property Point(ByVal index As Integer) As PointF
+  Public ReadOnly Property Point(ByVal index As Integer) As PointF Implements IdcElement.Point
     Get
       Return mPoint(index).Point
     End Get

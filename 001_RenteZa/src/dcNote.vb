@@ -451,7 +451,7 @@ Public Class dcNote
         Return True
     End Function
 
-    Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF
+    Public ReadOnly Property Point(ByVal index As Integer) As System.Drawing.PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get
@@ -479,7 +479,7 @@ Public Class dcNote
     End Function
 
     Public Function SetPoint(ByVal mc As SetPointContext, ByVal p As System.Drawing.PointF) As Boolean Implements IdcElement.SetPoint
-        If mc.Index() >= 0 AndAlso mc.Index() <= mPoint.Length() Then
+        If mc.Index >= 0 AndAlso mc.Index <= mPoint.Length() Then
             mPoint(mc.Index).Point = mc.RoundPoint(p)
             Return True
         Else

@@ -5,10 +5,10 @@ Imports System.Globalization
 
 
 Public Class dcPainter
-    Implements TorvoVex.IPainter
+    Implements IPainter
     Implements IDisposable
 
-    Private mMode As TorvoVex.PainterModes = TorvoVex.PainterModes.Screen
+    Private mMode As PainterModes = PainterModes.Screen
     Private mFontTop As Font
     Private mFont As Font
     Private mFontBold As Font
@@ -126,7 +126,7 @@ Public Class dcPainter
     ''' Convert turns a device point into a world point. For example, with zoom 2 and offset x 100,
     ''' pixel 120 gives 10. With InvertiY, world Y grows upward from mOffsety.
     ''' </summary>
-    Public Function Convert(ByVal X As Single, ByVal Y As Single) As PointF Implements TorvoVex.IPainter.Convert
+    Public Function Convert(ByVal X As Single, ByVal Y As Single) As PointF Implements IPainter.Convert
         Dim p As New PointF
         p.X = (X - mOffsetx) / mZoom
         If InvertiY Then
@@ -141,7 +141,7 @@ Public Class dcPainter
     ''' Scala turns a device distance into world units without offsets, changing the sign of Y when
     ''' it is inverted.
     ''' </summary>
-    Public Function Scala(ByVal p As PointF) As PointF Implements TorvoVex.IPainter.Scala
+    Public Function Scala(ByVal p As PointF) As PointF Implements IPainter.Scala
         p.X = p.X / mZoom
         If InvertiY Then
             p.Y = -p.Y / mZoom
@@ -150,13 +150,13 @@ Public Class dcPainter
         End If
         Return p
     End Function
-    Public Function Convert(ByVal p As PointF) As PointF Implements TorvoVex.IPainter.Convert
+    Public Function Convert(ByVal p As PointF) As PointF Implements IPainter.Convert
         Return Convert(p.X, p.Y)
     End Function
     ''' <summary>
     ''' InvConvert is the inverse of Convert and gives device pixels for a world point.
     ''' </summary>
-    Public Function InvConvert(ByVal p As PointF) As PointF Implements TorvoVex.IPainter.InvConvert
+    Public Function InvConvert(ByVal p As PointF) As PointF Implements IPainter.InvConvert
 
         Dim pc As PointF
         pc.X = mZoom * p.X + mOffsetx
@@ -194,24 +194,24 @@ Public Class dcPainter
         End If
     End Function
 
-    Public Function CreatePrintPainter() As TorvoVex.IPainter Implements TorvoVex.IPainter.CreatePrintPainter
+    Public Function CreatePrintPainter() As IPainter Implements IPainter.CreatePrintPainter
         ' The print painter gets Printer mode and only these four settings. Zoom, offsets,
         ' InvertiY, Rotate and the other Show flags keep their defaults.
         Dim pr As New dcPainter(mBorderManager)
-        pr.mMode = TorvoVex.PainterModes.Printer
+        pr.mMode = PainterModes.Printer
         pr.showBorder = showBorder
         pr.fontAngle = fontAngle
         pr.fontZoom = fontZoom
         pr.showArcMeasure = showArcMeasure
         Return pr
     End Function
-    Public ReadOnly Property Mode() As TorvoVex.PainterModes Implements TorvoVex.IPainter.Mode
+    Public ReadOnly Property Mode() As PainterModes Implements IPainter.Mode
         Get
             Return mMode
         End Get
     End Property
 
-    Public Property Offsety() As Single Implements TorvoVex.IPainter.Offsety
+    Public Property Offsety() As Single Implements IPainter.Offsety
         Get
             Return mOffsety
         End Get
@@ -220,7 +220,7 @@ Public Class dcPainter
         End Set
     End Property
 
-    Public Property Offsetx() As Single Implements TorvoVex.IPainter.Offsetx
+    Public Property Offsetx() As Single Implements IPainter.Offsetx
         Get
             Return mOffsetx
         End Get
@@ -231,7 +231,7 @@ Public Class dcPainter
     Public Property Rotate As Single
 
     Public Sub Paint(ByVal DestSize As SizeF, _
-                ByVal g As Graphics, ByVal prj As TorvoVex.IProject) Implements TorvoVex.IPainter.Paint
+                ByVal g As Graphics, ByVal prj As IProject) Implements IPainter.Paint
         g.SmoothingMode = SmoothingMode.HighQuality
         g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
         g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBilinear
@@ -374,7 +374,7 @@ Public Class dcPainter
     End Sub
 
     Public Sub Paint(ByVal RealMousePoint As PointF, ByVal DestSize As SizeF, _
-                ByVal g As Graphics, ByVal prj As TorvoVex.IProject) Implements TorvoVex.IPainter.Paint
+                ByVal g As Graphics, ByVal prj As IProject) Implements IPainter.Paint
         ' Any failing statement is skipped and painting goes on with the next one.
         On Error Resume Next
         g.ResetTransform()
@@ -388,7 +388,7 @@ Public Class dcPainter
         ' come before the element passes, and the legend must come after them.
         mBorderManager.clearUsed()
         Dim doc As dcDocument = prj
-        If doc.CmdEngine.ShowGrid AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+        If doc.CmdEngine.ShowGrid AndAlso Me.Mode = PainterModes.Screen Then
             Me.PaintGrid(g, dpensUnlock, DestSize, doc.CmdEngine)
         End If
         Dim cmp As PointF = cp(RealMousePoint)
@@ -409,18 +409,18 @@ Public Class dcPainter
         ' the whole view.
         p1 = cp(p1)
         p2 = cp(p2)
-        If ShowAsse AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+        If ShowAsse AndAlso Me.Mode = PainterModes.Screen Then
             g.DrawLine(dpensUnlock.LightGray, p1.X, cmp.Y, p2.X, cmp.Y)
             g.DrawLine(dpensUnlock.LightGray, cmp.X, p1.Y, cmp.X, p2.Y)
         End If
-        If Me.Mode = TorvoVex.PainterModes.Screen Then
+        If Me.Mode = PainterModes.Screen Then
             Paint(g, DestSize, dpensUnlock, doc.GhostItem)
-            Paint(g, dpensUnlock, prj.CmdEngine.CadRefGuide)
+            Paint(g, dpensUnlock, doc.CmdEngine.CadRefGuide)
 
         End If
 
         'Paint guidelines 
-        If Me.Mode = TorvoVex.PainterModes.Screen Then
+        If Me.Mode = PainterModes.Screen Then
 
             If ShowIngombroProgetto Then
 
@@ -431,7 +431,7 @@ Public Class dcPainter
             End If
             Dim RSel As Single = DIM_SEL / mZoom / DIV_C_SEL
             Dim lst As List(Of PointF)
-            lst = doc.CmdEngine.GetGuideLinesPoints()
+            lst = doc.CmdEngine.GetGuideLinesPoints(True)
             For gi As Integer = 0 To lst.Count - 1
                 If poly.Contains(lst(gi)) Then
                     FillCircle(g, Brushes.BlueViolet, lst(gi).X, lst(gi).Y, RSel)
@@ -440,9 +440,8 @@ Public Class dcPainter
         End If
 
 
-        Dim icol As TorvoVex.IEnumerator = New dcEnumerator(prj)
+        Dim icol As dcEnumerator = New dcEnumerator(prj)
         icol.Reset()
-        Dim tutti As TorvoVex.eTrova
 
         Dim hImage As Boolean
         Dim hPolin As Boolean
@@ -457,7 +456,6 @@ Public Class dcPainter
         For pass = 0 To 2
             icol.Reset()
             dPens = dpensUnlock
-            tutti = TorvoVex.eTrova.esclusoFiltro
             hImage = True
             hPolin = True
             hPDimens = True
@@ -485,7 +483,7 @@ Public Class dcPainter
 
             End Select
 
-            While icol.Read(tutti, hImage, hPolin, hPDimens, hFreeDim)
+            While icol.Read(hImage, hPolin, hPDimens, hFreeDim)
 
                 Dim po As dcPolyline
                 Dim ar As dcArc
@@ -552,7 +550,7 @@ Public Class dcPainter
         Next
 
         ' The element being created is drawn after all stored ones, always with the unlocked pens.
-        Dim newitem As TorvoVex.IdcElement = prj.getNewItem
+        Dim newitem As IdcElement = prj.getNewItem
         If newitem IsNot Nothing Then
             If TypeOf newitem Is dcPolyline Then
                 Dim po As dcPolyline = newitem
@@ -580,7 +578,7 @@ Public Class dcPainter
             End If
         End If
 
-        If ShowOrigine AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+        If ShowOrigine AndAlso Me.Mode = PainterModes.Screen Then
             DrawLine(g, dpensUnlock.Red, DIMARRQUOTE / mZoom, 0, 50 / mZoom - 16 / mZoom, 0)
             DrawLine(g, dpensUnlock.Blue, 0, DIMARRQUOTE / mZoom, 0, 50 / mZoom - 16 / mZoom)
             DrawArrow(g, 50 / mZoom, 0, 0, DIM_SEL, Color.Red, Color.FromArgb(100, Color.Red))
@@ -589,17 +587,17 @@ Public Class dcPainter
         End If
         ' The transform is reset so the status text sits at fixed pixels (6, 6) at any zoom. For
         ' example, mZoom 1.1 shows "Zoom:110%".
-        If Me.Mode = TorvoVex.PainterModes.Screen Then
+        If Me.Mode = PainterModes.Screen Then
             Dim ot As Drawing2D.Matrix = g.Transform
             g.ResetTransform()
             Dim s As String
-            s = "Zoom:" & CInt(mZoom * 100) & "% " & RealMousePoint.ToString & vbCrLf & prj.Message
+            s = "Zoom:" & CInt(mZoom * 100) & "% " & RealMousePoint.ToString & vbCrLf & doc.Message
             g.DrawString(s, mFontTop, Brushes.Black, 6, 6)
             g.Transform = ot
         End If
 
         Dim ds As dcDocument = prj
-        If Me.Mode = TorvoVex.PainterModes.Screen Then
+        If Me.Mode = PainterModes.Screen Then
             If ds.Selection IsNot Nothing Then
                 Me.Paint(g, dpensUnlock, ds.Selection)
             End If
@@ -773,7 +771,7 @@ Public Class dcPainter
         If trov Then
             ' Colour priority: ghost or printer output is always gold; otherwise selected beats
             ' hilighted, which beats normal.
-            If ghost OrElse Me.Mode = TorvoVex.PainterModes.Printer Then
+            If ghost OrElse Me.Mode = PainterModes.Printer Then
                 DrawLine(g, dpens.GoldGLine, p1.X, p1.Y, p2.X, p2.Y)
             ElseIf selected Then
                 DrawLine(g, dpens.VioletGLine, p1.X, p1.Y, p2.X, p2.Y)
@@ -1190,7 +1188,7 @@ Public Class dcPainter
         ' Circles of radius 1 or less draw no outline, only their points.
         If r > 1 Then
             g.DrawLine(dpens.LightGrayTrasp, Me.cx(cr.Center.X), Me.cy(cr.Center.Y), Me.cx(cr.Point(1).X), Me.cy(cr.Point(1).Y))
-            If Me.Mode = TorvoVex.PainterModes.Printer Then
+            If Me.Mode = PainterModes.Printer Then
                 g.DrawEllipse(dpens.BlueGLine, Me.cx(p.X), Me.cy(p.Y) - s, r * 2, r * 2)
             ElseIf cr.Selected.Enabled Then
 
@@ -1215,7 +1213,7 @@ Public Class dcPainter
 
         Select Case pt.PointObjType
             Case dcPoint.PointObjTypes.Origin
-                If pt.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+                If pt.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
                     DrawCircle(g, dpens.Green, p.X, p.Y, r / 2)
                     DrawCircle(g, dpens.GreenPoly, p.X, p.Y, r)
                     DrawRefPoints(g, dpens, pt, True)
@@ -1231,7 +1229,7 @@ Public Class dcPainter
                 Dim sz As SizeF = g.MeasureString(pt.ComponentType, mFont)
                 Dim rect As RectangleF
                 Dim br As SolidBrush
-                If pt.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+                If pt.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
                     DrawCircle(g, dpens.GreenPoly, p.X, p.Y, r)
                     DrawLine(g, dpens.Green, p.X - r, p.Y, p.X + r, p.Y)
                     DrawLine(g, dpens.Green, p.X, p.Y - r, p.X, p.Y + r)
@@ -1258,7 +1256,7 @@ Public Class dcPainter
                     br.Dispose()
                 End If
             Case Else
-                If pt.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+                If pt.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
                     DrawCircle(g, dpens.GreenPoly, p.X, p.Y, r)
                     DrawLine(g, dpens.GreenGLine, p.X - r, p.Y, p.X + r, p.Y)
                     DrawLine(g, dpens.GreenGLine, p.X, p.Y - r, p.X, p.Y + r)
@@ -1279,7 +1277,7 @@ Public Class dcPainter
     Private Sub Paint(ByVal g As Graphics, ByVal dpens As dcPens, _
         ByVal im As dcImage)
         ' On the printer an image, its handle line and its reference points are all skipped.
-        If Me.Mode = TorvoVex.PainterModes.Printer Then Return
+        If Me.Mode = PainterModes.Printer Then Return
         Dim p As PointF = im.Point(0)
         Dim img As Bitmap = im.image
         Dim p2 As PointF = im.Point(1)
@@ -1443,7 +1441,7 @@ Public Class dcPainter
 
         Select Case nt.Border
             Case dcNote.BorderTypes.DotDot
-                If nt.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+                If nt.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
                     g.FillPolygon(dpens.BrushLightGrayTrasp, p)
                     g.DrawPolygon(dpens.RedDot, p)
                 Else
@@ -1451,14 +1449,14 @@ Public Class dcPainter
                 End If
 
             Case dcNote.BorderTypes.Solid
-                If nt.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+                If nt.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
                     g.FillPolygon(dpens.BrushLightGrayTrasp, p)
                     g.DrawPolygon(dpens.Red, p)
                 Else
                     g.DrawPolygon(dpens.Black, p)
                 End If
             Case dcNote.BorderTypes.Dash
-                If nt.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+                If nt.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
                     g.FillPolygon(dpens.BrushLightGrayTrasp, p)
                     g.DrawPolygon(dpens.RedDash, p)
                 Else
@@ -1466,7 +1464,7 @@ Public Class dcPainter
                 End If
             ' Notes without a known border type show an outline only while selected on screen.
             Case Else
-                If nt.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+                If nt.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
                     g.FillPolygon(dpens.BrushLightGrayTrasp, p)
                     g.DrawPolygon(dpens.LightGray, p)
 
@@ -1489,7 +1487,7 @@ Public Class dcPainter
         Dim r As Single = cr.Radius
         Dim s As Single = 0
         If InvertiY Then s = r * 2
-        If cr.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+        If cr.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
             DrawQuotaLibera(g, dpens, cr.Center, cr.Point(1), True, ArrowStyles.None, ArrowStyles.None)
 
             g.DrawEllipse(dpens.Blue, Me.cx(p.X), Me.cy(p.Y) - s, r * 2, r * 2)
@@ -1602,7 +1600,7 @@ Public Class dcPainter
                     g.FillPolygon(br, p)
                     br.Dispose()
                 End If
-                If pl.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+                If pl.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
                     If pl.IsForo Then
                         If pl.isOpen = False Then
                             g.DrawPolygon(dpens.VioletPoly, p)
@@ -1653,7 +1651,7 @@ Public Class dcPainter
                 Dim ar As Arc
                 Dim pen1 As Pen = New Pen(Brushes.Black, 0.0!)
                 For i = 0 To pl.PointsCount - 1
-                    If pl.PointType(i) = dcPoint.PointTypes.Arc Then
+                    If pl.PointType(i) = PointTypes.Arc Then
 
                         ' Neighbours wrap around, so an arc point at index 0 uses the last point
                         ' as its start.
@@ -1707,12 +1705,12 @@ Public Class dcPainter
             DrawRefPoints(g, dpens, pl, True)
 
             Dim DRS As Single
-            If Me.Mode = TorvoVex.PainterModes.Screen Then
+            If Me.Mode = PainterModes.Screen Then
                 DRS = DIM_SEL_ORI / mZoom / DIV_C_SEL
                 ' Both branches leave the loop at once, so only point 0 gets a start marker: gold
                 ' if it is an arc point, firebrick otherwise. A polyline with no points gets none.
                 For i = 0 To pl.PointsCount - 1
-                    If pl.PointType(i) = dcPoint.PointTypes.Arc Then
+                    If pl.PointType(i) = PointTypes.Arc Then
                         FillCircle(g, Brushes.Gold, pl.Point(i).X, pl.Point(i).Y, DRS)
                         Exit For
                     Else
@@ -1745,8 +1743,8 @@ Public Class dcPainter
                     bord = Me.mBorderManager.getBorder(lab)
 
                     Dim bArc As Boolean = False
-                    If pl.PointType(i) = dcPoint.PointTypes.Arc _
-                  OrElse pl.PointType(I1) = dcPoint.PointTypes.Arc Then
+                    If pl.PointType(i) = PointTypes.Arc _
+                  OrElse pl.PointType(I1) = PointTypes.Arc Then
                         bArc = True
                     End If
                     Dim pn As Pen = Nothing
@@ -1761,7 +1759,7 @@ Public Class dcPainter
                     ' only when i itself is the arc point, using i−1, i and i+1. If only the next
                     ' point is an arc point, this edge draws no border line.
                     If bArc Then
-                        If pl.PointType(i) = dcPoint.PointTypes.Arc Then
+                        If pl.PointType(i) = PointTypes.Arc Then
                             Dim ia As Integer = i - 1
                             If ia < 0 Then ia = pl.PointsCount - 1
                             If bord IsNot Nothing Then
@@ -1794,7 +1792,7 @@ Public Class dcPainter
                                 g.DrawImageUnscaled(im, CInt(pe.X - im.Width * 0.5), CInt(pe.Y - im.Height * 0.5))
                                 g.Transform = tm
                             Else
-                                g.DrawEllipse(Pens.Red, Me.cx(pe.X) - rx * 0.5, Me.cy(pe.Y) - rx * 0.5, rx, rx)
+                                g.DrawEllipse(Pens.Red, Me.cx(pe.X) - rx * 0.5F, Me.cy(pe.Y) - rx * 0.5F, rx, rx)
                                 g.DrawString(pl.BrColorLabel(i), mFont, Brushes.Gray, cp(pe))
                             End If
                         End If
@@ -1826,7 +1824,7 @@ Public Class dcPainter
                             g.DrawImageUnscaled(im, CInt(pe.X - im.Width * 0.5), CInt(pe.Y - im.Height * 0.5))
                             g.Transform = tm
                         Else
-                            g.DrawEllipse(Pens.Red, Me.cx(pe.X) - rx * 0.5, Me.cy(pe.Y) - rx * 0.5, rx, rx)
+                            g.DrawEllipse(Pens.Red, Me.cx(pe.X) - rx * 0.5F, Me.cy(pe.Y) - rx * 0.5F, rx, rx)
                             g.DrawString(pl.BrColorLabel(i), mFont, Brushes.Gray, cp(pe))
                         End If
                     End If
@@ -1839,14 +1837,14 @@ Public Class dcPainter
 
             DrawSelectionHilights(g, dpens, pl)
             DRS = DIM_SEL / mZoom / DIV_C_SEL
-            If Me.Mode = TorvoVex.PainterModes.Screen Then
+            If Me.Mode = PainterModes.Screen Then
 
                 ' p was converted to drawing space at the start, so this centroid needs no cp.
                 pe = Geometry.GetCentroidPolygon(p)
                 g.FillEllipse(Brushes.BlueViolet, pe.X - DRS, pe.Y - DRS, DRS + DRS, DRS + DRS)
             End If
 
-            If pl.Selected.Enabled AndAlso Me.Mode = TorvoVex.PainterModes.Screen Then
+            If pl.Selected.Enabled AndAlso Me.Mode = PainterModes.Screen Then
 
                 Dim pn As New Pen(Brushes.Red, 1.0! / mZoom)
                 Dim pn1 As New Pen(Brushes.Blue, 1.0! / mZoom)
@@ -1870,11 +1868,11 @@ Public Class dcPainter
         End Try
 
     End Sub
-    Private Sub DrawRefPoints(ByVal g As Graphics, ByVal dpens As dcPens, ByVal el As TorvoVex.IdcElement, ByVal medio As Boolean)
+    Private Sub DrawRefPoints(ByVal g As Graphics, ByVal dpens As dcPens, ByVal el As IdcElement, ByVal medio As Boolean)
         ' Locked layers, locked elements and printer output get no reference points.
         If el.Layer.Locked Then Return
         If el.Locked Then Return
-        If Me.Mode = TorvoVex.PainterModes.Printer Then Return
+        If Me.Mode = PainterModes.Printer Then Return
 
         Dim ri As Single = DIM_SEL / mZoom / DIV_C_SEL
         Dim i As Integer
@@ -1883,13 +1881,13 @@ Public Class dcPainter
             ' Snap points are filled and other points are outlined. Arc points are orange, and the
             ' rest are blue-violet.
             If el.isSnapPoint(i) Then
-                If el.PointType(i) = dcPoint.PointTypes.Arc Then
+                If el.PointType(i) = PointTypes.Arc Then
                     FillCircle(g, Brushes.Orange, el.Point(i).X, el.Point(i).Y, ri)
                 Else
                     FillCircle(g, Brushes.BlueViolet, el.Point(i).X, el.Point(i).Y, ri)
                 End If
             Else
-                If el.PointType(i) = dcPoint.PointTypes.Arc Then
+                If el.PointType(i) = PointTypes.Arc Then
                     DrawCircle(g, Pens.Orange, el.Point(i).X, el.Point(i).Y, ri)
                 Else
 
@@ -1915,11 +1913,11 @@ Public Class dcPainter
 
     End Sub
 
-    Private Sub DrawSelectionHilights(ByVal g As Graphics, ByVal dpens As dcPens, ByVal el As TorvoVex.IdcElement)
+    Private Sub DrawSelectionHilights(ByVal g As Graphics, ByVal dpens As dcPens, ByVal el As IdcElement)
         ' Locked layers, locked elements and printer output get no highlight squares.
         If el.Layer.Locked Then Return
         If el.Locked Then Return
-        If Me.Mode = TorvoVex.PainterModes.Printer Then Return
+        If Me.Mode = PainterModes.Printer Then Return
         Dim r As Single = DIM_SEL / mZoom
         Dim pt As PointF
         Dim i As Integer
@@ -2002,7 +2000,7 @@ Public Class dcPainter
 
     End Sub
 
-    Public Property Zoom() As Single Implements TorvoVex.IPainter.Zoom
+    Public Property Zoom() As Single Implements IPainter.Zoom
         Get
             Return mZoom
         End Get
@@ -2022,7 +2020,7 @@ Public Class dcPainter
     ''' <summary>
     ''' The visible world rectangle, normalised because InvertiY swaps the Y order of the corners.
     ''' </summary>
-    Public Function GetScreenRect(ByVal sz As Size) As System.Drawing.RectangleF Implements TorvoVex.IPainter.GetScreenRect
+    Public Function GetScreenRect(ByVal sz As Size) As System.Drawing.RectangleF Implements IPainter.GetScreenRect
         Dim p As PointF = Convert(0, 0)
         Dim p1 As PointF = Convert(sz.Width, sz.Height)
         Dim pMin As PointF = p

@@ -357,7 +357,7 @@ Public Class dcPoint
         Return True
     End Function
 
-    Public ReadOnly Property Point(ByVal index As Integer) As PointF
+    Public ReadOnly Property Point(ByVal index As Integer) As PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get

@@ -2080,7 +2080,7 @@ Public Class dcPolyline
 
         Return False
     End Function
-    Public ReadOnly Property Point(ByVal index As Integer) As PointF
+    Public ReadOnly Property Point(ByVal index As Integer) As PointF Implements IdcElement.Point
         Get
             Return mPoint(index).Point
         End Get

@@ -119,7 +119,7 @@ ByVal wRemoveMsg As Int32) As Boolean
         Select Case (e.KeyCode)
             ' Rows are added in reverse and docked to the top, so a higher index sits higher on
             ' screen. Up past the last index wraps to index 0, the bottom row.
-            Case Microsoft.VisualBasic.KeyCodeConstants.vbKeyUp
+            Case Keys.Up
                 If Not Me.Parent Is Nothing Then
                     idx = Me.Parent.Controls.IndexOf(Me) + 1
                     If idx > Me.Parent.Controls.Count - 1 AndAlso (Me.Parent.Controls.Count > 0) Then
@@ -135,7 +135,7 @@ ByVal wRemoveMsg As Int32) As Boolean
                 Return
             ' Down goes to the row below. Below index 0 it wraps to the last index, which is the
             ' top row.
-            Case Microsoft.VisualBasic.KeyCodeConstants.vbKeyDown
+            Case Keys.Down
                 If Not Me.Parent Is Nothing Then
                     idx = Me.Parent.Controls.IndexOf(Me) - 1
                     If idx < 0 Then

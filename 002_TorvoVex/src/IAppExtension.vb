@@ -28,3 +28,8 @@ Public Interface IAppExtension
 
     Sub setData(ByVal params() As Object)
 End Interface
+''' <summary>
+''' The environment that the program loading an extension hands to Execute.
+''' </summary>
+Public Interface IAppAmbient
+End Interface

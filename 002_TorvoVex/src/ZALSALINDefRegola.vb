@@ -192,14 +192,14 @@ removeP:
                             Case 10
                                 If Val(w1(Ind)) <> 0 Then .CellChecked(i, 0) = CheckState.Checked Else Continue For
                             Case 0
-                                .Cell(i, 2) = RegolaTabellaCodice(w1(Ind))
+                                .CellText(i, 2) = RegolaTabellaCodice(w1(Ind))
                             Case 1
-                                .Cell(i, 1) = w1(Ind)
+                                .CellText(i, 1) = w1(Ind)
                             Case 7
                                 .CellData(i, 8) = w1(Ind)
-                                If (Len(w1(Ind).TrimEnd)) Then .Cell(i, 8) = "X" Else .Cell(i, 8) = String.Empty
+                                If (Len(w1(Ind).TrimEnd)) Then .CellText(i, 8) = "X" Else .CellText(i, 8) = String.Empty
                             Case Else
-                                .Cell(i, Ind + 1) = w1(Ind)
+                                .CellText(i, Ind + 1) = w1(Ind)
                         End Select
                     Next Ind
                     If Not Reg Is Nothing Then
@@ -223,10 +223,10 @@ removeP:
         Dim valc As Object
         With vDef
             For row = 1 To .Rows - 1
-                txt = .Cell(row, 1)
+                txt = .CellText(row, 1)
                 ' Rows with an empty name are not saved.
                 If txt.Length > 0 Then
-                    txt = CodiceTabella(.Cell(row, 2)) & "," & txt
+                    txt = CodiceTabella(.CellText(row, 2)) & "," & txt
                     For c = 3 To 10
                         If c = 8 Then
                             valc = .Cell(ZalsalinDataGridView.CellPropertySettings.flexcpData, row, c)
@@ -236,7 +236,7 @@ removeP:
                                 txt = txt & ","
                             End If
                         Else
-                            txt = txt & "," & .Cell(row, c)
+                            txt = txt & "," & .CellText(row, c)
                         End If
                     Next
                     'Serve un bit qui se non gli passo per compatibilità nr va sempre su
@@ -248,7 +248,7 @@ removeP:
                     'fino qui 10 posizioni
                     'ora gli dati extra da 12,se ci sono
                     For c = 12 To .Cols - 1
-                        txt = txt & "," & .Cell(row, c)
+                        txt = txt & "," & .CellText(row, c)
                     Next
                     ' Empty trailing fields are dropped, so a row with only type "Variante" and
                     ' name "Nome" saves as "T,Nome".
