@@ -258,7 +258,7 @@ removeP:
 
 
                     ' Lines are joined with a line break for Carica to split on vbCrLf.
-                    If sb.Length > 0 Then sb.AppendLine()
+                    If sb.Length > 0 Then sb.Append(vbCrLf)
                     sb.Append(txt)
                     txt = .Cell(ZalsalinDataGridView.CellPropertySettings.flexcpData, row, 11)
                     If Not Reg Is Nothing AndAlso txt.Length > 0 Then
