@@ -1,0 +1,31 @@
+Imports RenteZa
+
+''' <summary>
+''' Shared helpers: a temporary folder per test, and closing a modal dialog once it has been shown,
+''' so a test can go through ShowDialog as the host does.
+''' </summary>
+Public Module Helpers
+    Public Function TempDir() As String
+        Dim d As String = IO.Path.Combine(IO.Path.GetTempPath(), "rz" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    Public Sub CloseWhenShown(ByVal f As Form, Optional ByVal act As Action = Nothing)
+        AddHandler f.Shown, Sub()
+                                f.BeginInvoke(Sub()
+                                                  If act IsNot Nothing Then act()
+                                                  f.Close()
+                                              End Sub)
+                            End Sub
+    End Sub
+
+    Public Function Polylines(ByVal doc As dcDocument) As List(Of dcPolyline)
+        Dim res As New List(Of dcPolyline)
+        Dim en As New dcEnumerator(doc)
+        While en.Read(True, True, True, True)
+            If TypeOf en.Current Is dcPolyline Then res.Add(en.Current)
+        End While
+        Return res
+    End Function
+End Module
