@@ -9,7 +9,7 @@ export MONO_IOMAP=all
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd tests/bin/Debug/net48
 set +e
-timeout 1800 xvfb-run -a mono "$runner" Tests.dll -noshadow 2>&1 | grep -v '^SendMessage' | tee /tmp/xunit-summary.txt
+timeout 1800 xvfb-run -a mono "$runner" Tests.dll -noshadow 2>&1 | grep --line-buffered -v '^SendMessage' | tee /tmp/xunit-summary.txt
 rc=${PIPESTATUS[0]}
 set -e
 line=$(grep -E 'Tests +Total:' /tmp/xunit-summary.txt | tail -1)

@@ -304,7 +304,7 @@ Partial Public Class CadPanel
 
     Friend Function CreateDxfDocument() As Object
         Try
-            Dim ZALSALINCtrlT As Type = System.Reflection.Assembly.LoadFile(IO.Path.Combine(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetAssembly(GetType(CadPanel)).CodeBase.Replace("file:///", "")), "netDxf.dll")).GetType("netDxf.DxfDocument", False)
+            Dim ZALSALINCtrlT As Type = System.Reflection.Assembly.LoadFile(IO.Path.Combine(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetAssembly(GetType(CadPanel)).Location), "netDxf.dll")).GetType("netDxf.DxfDocument", False)
             If (ZALSALINCtrlT IsNot Nothing) Then
                 Return Activator.CreateInstance(ZALSALINCtrlT)
             End If
@@ -319,7 +319,7 @@ Partial Public Class CadPanel
     ''' </summary>
     Private Sub CreateZALSALINCtrl()
         Try
-            Dim ZALSALINCtrlT As Type = System.Reflection.Assembly.LoadFile(IO.Path.Combine(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetAssembly(GetType(CadPanel)).CodeBase.Replace("file:///", "")), "TorvoVex.dll")).GetType("TorvoVex.TradEngine", False)
+            Dim ZALSALINCtrlT As Type = System.Reflection.Assembly.LoadFile(IO.Path.Combine(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetAssembly(GetType(CadPanel)).Location), "TorvoVex.dll")).GetType("TorvoVex.TradEngine", False)
             If (ZALSALINCtrlT IsNot Nothing) Then
                 Activator.CreateInstance(ZALSALINCtrlT, New Object() {"Empty"})
             End If

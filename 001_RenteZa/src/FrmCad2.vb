@@ -417,7 +417,7 @@ Public Class FrmCad2
                     ' Answering No replaces the drawing with a new DXF document. Yes adds the DXF
                     ' through ImportGhostDXF and keeps the current shapes.
                     If dcGlob.messageBox(Me, "Mantenere le sagome? ", "Domanda", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> Windows.Forms.DialogResult.Yes Then
-                        CurDir(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetAssembly(GetType(CadPanel)).CodeBase.Replace("file:///", "")))
+                        ChDir(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetAssembly(GetType(CadPanel)).Location))
                         Me.CadPanel.CreateDxfDocument()
                         Me.CadPanel.Import(dlg.FileName, RenteZa.CadPanel.ImportExportTypes.Dxf)
                     Else
@@ -431,7 +431,7 @@ Public Class FrmCad2
         Catch ex As Exception
             dcGlob.messageBox(Me, ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            CurDir(lastDir)
+            ChDir(lastDir)
         End Try
 
         bindSelection()

@@ -344,7 +344,10 @@ Public Class dcDxfImpExp
                             tmp.Layer.Elements.Add(tmp)
                             tmp.IsAdded = True
                         Else
-                            tmp = New dcArc(p0, New PointF(p0.X + 30.0F, p0.Y + 20.0F), p1, l)
+                            ' The middle point lies off the chord's midpoint by bulge times half
+                            ' the chord, to the right of p0->p1 for a positive bulge.
+                            Dim b As Single = bulgeLst(i1) / 2
+                            tmp = New dcArc(p0, New PointF((p0.X + p1.X) / 2 + b * (p1.Y - p0.Y), (p0.Y + p1.Y) / 2 - b * (p1.X - p0.X)), p1, l)
                             tmp.Layer.Elements.Add(tmp)
                             tmp.IsAdded = True
                         End If

@@ -238,15 +238,14 @@ Public Class DxfDocument
                 Dim lw As New LwPolyline(New List(Of LwPolylineVertex), (CInt(r.Num(70)) And 1) <> 0)
                 lw.Elevation = r.Num(38)
                 For Each p In r.Pairs
-                    Dim v As Double = Double.Parse(p.Value, NumberStyles.Float, Inv)
                     Select Case p.Key
                         Case 10
-                            lw.Vertexes.Add(New LwPolylineVertex(v, 0, 0))
+                            lw.Vertexes.Add(New LwPolylineVertex(Double.Parse(p.Value, NumberStyles.Float, Inv), 0, 0))
                         Case 20
                             Dim last = lw.Vertexes(lw.Vertexes.Count - 1)
-                            last.Location = New Vector3(last.Location.X, v, 0)
+                            last.Location = New Vector3(last.Location.X, Double.Parse(p.Value, NumberStyles.Float, Inv), 0)
                         Case 42
-                            lw.Vertexes(lw.Vertexes.Count - 1).Bulge = v
+                            lw.Vertexes(lw.Vertexes.Count - 1).Bulge = Double.Parse(p.Value, NumberStyles.Float, Inv)
                     End Select
                 Next
                 e = lw

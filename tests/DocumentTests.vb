@@ -1,0 +1,163 @@
+Imports RenteZa
+
+''' <summary>
+''' Painting, the .jcad file, DXF import and export, and the native stand-in's jobs.
+''' </summary>
+Public Class DocumentTests
+    Private Shared Function Canvas(ByVal sagoma As String) As CadPanel
+        Dim cad As New CadPanel With {.Size = New Size(400, 300)}
+        Assert.True(cad.Import(sagoma, CadPanel.ImportExportTypes.Sag))
+        Return cad
+    End Function
+
+    Private Shared Function InkPixels(ByVal bmp As Bitmap) As Integer
+        Dim n As Integer = 0
+        For x = 0 To bmp.Width - 1
+            For y = 0 To bmp.Height - 1
+                Dim c = bmp.GetPixel(x, y)
+                If c.A > 0 AndAlso (c.R < 200 OrElse c.G < 200 OrElse c.B < 200) Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
+    <Fact>
+    Public Sub PaintingDrawsShapesGuidesDimensionsAndPoints()
+        Dim cad = Canvas("0,0,100,0,100,50,0,50")
+        Dim lay = cad.Project.getLayer0
+        Using bmp As New Bitmap(400, 300), g = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            cad.drawToGraphics(g, New RectangleF(0, 0, 400, 300))
+            Dim shapeOnly As Integer = InkPixels(bmp)
+            Assert.True(shapeOnly > 200)
+            lay.Elements.Add(New dcGuideline(New PointF(-50, 25), New PointF(150, 25), lay))
+            lay.Elements.Add(New dcLinearDimension(New PointF(0, 0), New PointF(100, 0), lay))
+            lay.Elements.Add(New dcPoint(New PointF(50, 25), String.Empty, lay))
+            g.Clear(Color.White)
+            cad.drawToGraphics(g, New RectangleF(0, 0, 400, 300))
+            Assert.True(InkPixels(bmp) > shapeOnly + 100)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub JcadSavesAndOpensAWholeDrawing()
+        Dim cad = Canvas("0,0,100,0,A20,100,50,50,80,0,50,FO,20,10,40,10,40,30,20,30")
+        Dim lay = cad.Project.getLayer0
+        lay.Elements.Add(New dcGuideline(New PointF(0, -10), New PointF(100, -10), lay))
+        lay.Elements.Add(New dcLinearDimension(New PointF(0, 0), New PointF(100, 0), lay))
+        Dim locked As New dcLayer("bloccato", 7) With {.Locked = True}
+        cad.Project.Layers.Add(locked)
+        Dim file As String = IO.Path.Combine(TempDir(), "d.jcad")
+        Assert.True(New dcCadImpExp().Export(cad.Project, file))
+
+        Dim cad2 As New CadPanel
+        Assert.True(cad2.Import(file, CadPanel.ImportExportTypes.Json))
+        Dim doc = cad2.Project
+        Assert.Equal(cad.Project.Layers.Count, doc.Layers.Count)
+        Assert.True(doc.Layers.Single(Function(l) l.Name = "bloccato").Locked)
+        Dim types = doc.GetElemets.Select(Function(e) e.GetType.Name).OrderBy(Function(n) n).ToArray
+        Assert.Equal(cad.Project.GetElemets.Select(Function(e) e.GetType.Name).OrderBy(Function(n) n).ToArray, types)
+        Dim pls = Polylines(doc)
+        Dim outer = pls.Single(Function(p) Not p.IsForo)
+        Assert.Single(pls.Where(Function(p) p.IsForo))
+        Assert.Contains(Enumerable.Range(0, outer.PointsCount), Function(i) outer.PointType(i) = PointTypes.Arc AndAlso outer.Point(i) = New PointF(50, 80))
+    End Sub
+
+    <Fact>
+    Public Sub OlderJcadMissingKeysLoadsWithDefaults()
+        Dim file As String = IO.Path.Combine(TempDir(), "old.jcad")
+        IO.File.WriteAllText(file, "{""DOC"":{""NLAY"":1,""LAY0"":{""NN"":1,""ELE0"":{""TY"":""dcPolyline"",""PTS"":[""0,0,0"",""0,10,0"",""0,10,10""]}}}}")
+        Dim doc = New dcCadImpExp().Import(file)
+        Dim pl = Polylines(doc).Single
+        Assert.False(pl.IsForo)
+        Assert.False(pl.Locked)
+        Assert.Equal(3, pl.PointsCount)
+        Assert.False(doc.Layers(0).Locked)
+    End Sub
+
+    <Fact>
+    Public Sub DxfExportIsReadBackByTheImport()
+        Dim cad = Canvas("0,0,100,0,100,50,0,50")
+        cad.addESag("200,0,300,0,A20,300,50,250,75,200,50")
+        Dim file As String = IO.Path.Combine(TempDir(), "out.dxf")
+        Assert.True(New dcDxfImpExp().Export(file, cad.Project, Nothing))
+        Assert.Contains("AC1009", IO.File.ReadAllText(file))
+        Dim doc = New dcDxfImpExp().Import(file, Nothing)
+        Dim els = doc.GetElemets
+        Assert.Contains(els.OfType(Of dcLine), Function(l) l.Point(0).X = 100 AndAlso l.Point(1).X = 100 AndAlso Math.Abs(l.Point(0).Y - l.Point(1).Y) = 50)
+        Dim arc = els.OfType(Of dcArc).Single
+        Assert.InRange(arc.Point(1).X, 249.0F, 251.0F)
+        Assert.InRange(arc.Point(1).Y, 74.0F, 76.0F)
+    End Sub
+
+    <Fact>
+    Public Sub HandMadeDxfImportsIntoLockedLayers()
+        Dim file As String = IO.Path.Combine(TempDir(), "in.dxf")
+        Dim pairs As String() = {
+            "0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER", "0", "LAYER", "2", "A", "0", "ENDTAB", "0", "ENDSEC",
+            "0", "SECTION", "2", "ENTITIES",
+            "0", "LINE", "8", "A", "10", "0", "20", "0", "30", "0", "11", "10", "21", "0", "31", "0",
+            "0", "ARC", "8", "A", "10", "0", "20", "0", "30", "0", "40", "10", "50", "0", "51", "90",
+            "0", "CIRCLE", "8", "A", "10", "5", "20", "6", "30", "0", "40", "3",
+            "0", "LWPOLYLINE", "8", "A", "90", "3", "70", "1", "10", "0", "20", "0", "10", "4", "20", "0", "10", "4", "20", "4",
+            "0", "LINE", "8", "NOTHERE", "10", "0", "20", "0", "30", "0", "11", "1", "21", "1", "31", "0",
+            "0", "ENDSEC", "0", "EOF"}
+        IO.File.WriteAllLines(file, pairs)
+        Dim doc = New dcDxfImpExp().Import(file, Nothing)
+        Dim lay = doc.Layers.Single(Function(l) l.Name = "A")
+        Assert.True(lay.Locked)
+        Dim els = lay.Elements
+        Assert.Equal(1 + 3, els.OfType(Of dcLine).Count)
+        Dim arc = els.OfType(Of dcArc).Single
+        Assert.Equal(New PointF(10, 0), arc.Point(0))
+        Dim cir = els.OfType(Of dcCircle).Single
+        Assert.Equal(New PointF(5, 6), cir.Center)
+        Assert.Equal(3.0F, cir.Radius, 3)
+        Assert.Equal(6, doc.GetElemets.Count)
+
+        ' A DXF circle survives a .jcad save and load as a circle, not a guide.
+        Dim jc As String = IO.Path.Combine(TempDir(), "c.jcad")
+        Call New dcCadImpExp().Export(doc, jc)
+        Dim back = New dcCadImpExp().Import(jc).GetElemets.OfType(Of dcCircle).Single
+        Assert.Equal(3.0F, back.Radius, 3)
+    End Sub
+
+    <Fact>
+    Public Sub ExpressionsAreEvaluatedNatively()
+        Assert.Equal(20.0F, Geometry.Calcola("10+5*2"))
+        Assert.Equal(25.0F, Geometry.Calcola("100/4"))
+        Assert.Equal(-6.0F, Geometry.Calcola("-(1+2)*2"))
+        Assert.Equal(0.0F, Geometry.Calcola("abc"))
+        Dim cad = Canvas("0,0,50*2,0,100,50,0,50")
+        Dim pl = Polylines(cad.Project).Single
+        Assert.Contains(Enumerable.Range(0, pl.PointsCount), Function(i) pl.Point(i) = New PointF(100, 0))
+    End Sub
+
+    <Fact>
+    Public Sub BooleansMergeAndCutShapes()
+        Dim cad = Canvas("0,0,100,0,100,100,0,100")
+        cad.addESag("50,50,150,50,150,150,50,150")
+        cad.Project.CmdEngine.booleane(cad.Project)
+        Dim pls = Polylines(cad.Project)
+        Dim union = pls.Single
+        Assert.Equal(17500.0, Math.Abs(union.getArea), 0)
+
+        Dim cad2 = Canvas("0,0,100,0,100,100,0,100,FO,20,20,80,20,80,80,20,80")
+        cad2.Project.CmdEngine.booleane(cad2.Project)
+        Dim res = Polylines(cad2.Project)
+        Assert.Equal(2, res.Count)
+        Assert.Single(res.Where(Function(p) p.IsForo))
+    End Sub
+
+    <Fact>
+    Public Sub InflateMakesALargerOffsetCopy()
+        Dim cad = Canvas("0,0,100,0,100,50,0,50")
+        Dim pl = Polylines(cad.Project).Single
+        Dim res As dcPolyline = Nothing
+        Assert.True(cad.Project.CmdEngine.Inflate(pl, 10, res))
+        Dim b = res.GetBounds
+        Assert.Equal(120.0F, b.Width, 2)
+        Assert.Equal(70.0F, b.Height, 2)
+        Assert.Equal(2, Polylines(cad.Project).Count)
+    End Sub
+End Class
