@@ -20,6 +20,22 @@ Public Module Helpers
                             End Sub
     End Sub
 
+    ''' <summary>
+    ''' Answers the next message box with its default button, so a path that shows one can run.
+    ''' </summary>
+    Public Function AnswerMessageBoxes() As Timer
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                   If f.GetType.Name.Contains("MessageBox") Then
+                                       If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
     Public Function Polylines(ByVal doc As dcDocument) As List(Of dcPolyline)
         Dim res As New List(Of dcPolyline)
         Dim en As New dcEnumerator(doc)

@@ -1,0 +1,50 @@
+Imports RenteZa
+
+''' <summary>
+''' The canvas commands and side editors as the forms call them.
+''' </summary>
+Public Class EditorTests
+    Private Shared Function Canvas(ByVal sagoma As String) As CadPanel
+        Dim cad As New CadPanel With {.Size = New Size(400, 300)}
+        Assert.True(cad.Import(sagoma, CadPanel.ImportExportTypes.Sag))
+        Return cad
+    End Function
+
+    Private Shared Sub Click(ByVal cad As CadPanel, ByVal p As PointF)
+        Dim chk = cad.Project.CmdEngine.GetChecker(cad.Painter.Zoom, False)
+        cad.Project.CmdEngine.MouseDown(p, New RectangleF(-1000, -1000, 2000, 2000), chk, MouseButtons.Left, False, True, False)
+        cad.Project.CmdEngine.MouseUp(p, New RectangleF(-1000, -1000, 2000, 2000), chk, MouseButtons.Left, False, True)
+    End Sub
+
+    <Fact>
+    Public Sub ZoomWindowFramesTheDraggedRectangle()
+        Dim cad = Canvas("0,0,100,0,100,50,0,50")
+        Dim before As Single = cad.Painter.Zoom
+        Assert.True(cad.StartZoom())
+        Click(cad, New PointF(0, 0))
+        Click(cad, New PointF(10, 10))
+        Assert.True(cad.Painter.Zoom > before * 3)
+        Assert.Null(cad.Project.Selection)
+    End Sub
+
+    <Fact>
+    Public Sub CanvasMenuWithScriptExportRaisesTheScriptItem()
+        Dim f As New Form
+        Dim cad = Canvas("0,0,100,0,100,50,0,50")
+        f.Controls.Add(cad)
+        Dim raised As Boolean = False
+        AddHandler cad.ScriptToolStripMenuItemClick, Sub() raised = True
+        Dim mgr = DirectCast(cad.ContextMenuManager, StdContextMenuManager)
+        f.Show()
+        Assert.True(mgr.show(cad, New Point(10, 10), New PointF(0, 0)))
+        Assert.False(mgr.Menu.Items(2).Visible)
+        mgr.Menu.Close()
+        cad.ExportScriptEnabled = True
+        Assert.True(mgr.show(cad, New Point(10, 10), New PointF(0, 0)))
+        Assert.True(mgr.Menu.Items(2).Visible)
+        mgr.Menu.Items(2).PerformClick()
+        Assert.True(raised)
+        mgr.Menu.Close()
+        f.Close()
+    End Sub
+End Class

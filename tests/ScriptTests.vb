@@ -1,0 +1,81 @@
+Imports RenteZa
+
+''' <summary>
+''' Preset jobs (.cpre): listed, resolved with their variables and generated as FrmCad does.
+''' </summary>
+Public Class ScriptTests
+    Private Shared Function Find(Of T As Control)(ByVal f As Control, ByVal name As String) As T
+        Return DirectCast(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Opens FrmCad on an empty drawing with the given folder, selects the script and presses
+    ''' "Crea predefinita"; returns the shape handed back.
+    ''' </summary>
+    Private Shared Function CreaPredefinita(ByVal dir As String, ByVal name As String, Optional ByVal edit As Action(Of dcScript) = Nothing) As String
+        Dim f As New FrmCad
+        CloseWhenShown(f, Sub()
+                              Dim lst = Find(Of ListView)(f, "lstViewPreconf")
+                              Dim item = lst.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = name)
+                              item.Selected = True
+                              If edit IsNot Nothing Then edit(DirectCast(item.Tag, dcScript))
+                              Dim btn = Find(Of Button)(f, "dbtnCrea")
+                              Dim page As Control = btn
+                              While Not TypeOf page Is TabPage
+                                  page = page.Parent
+                              End While
+                              DirectCast(page.Parent, TabControl).SelectedTab = page
+                              btn.PerformClick()
+                          End Sub)
+        Dim sagoma As String = String.Empty
+        f.ShowDialog(sagoma, dir)
+        Return sagoma
+    End Function
+
+    <Fact>
+    Public Sub PresetWithSubtractGeneratesOutlineWithHole()
+        Dim dir As String = TempDir()
+        Dim pre As String = IO.Path.Combine(dir, "PreconfiguratiCAD")
+        IO.Directory.CreateDirectory(pre)
+        IO.File.WriteAllText(IO.Path.Combine(pre, "foro.cpre"), "!SAGOMA,20,20,40,20,40,40,20,40" & vbLf & "!SOTTRAI" & vbLf & "!SAGOMA,0,0,100,0,100,100,0,100" & vbLf)
+        Dim doc = New dcSagImpExp().Import(CreaPredefinita(dir, "foro"))
+        Dim pls = Polylines(doc)
+        Assert.Equal(2, pls.Count)
+        Assert.Equal(400.0, Math.Abs(pls.Single(Function(p) p.IsForo).getArea), 1)
+        Assert.Equal(10000.0, Math.Abs(pls.Single(Function(p) Not p.IsForo).getArea), 1)
+    End Sub
+
+    <Fact>
+    Public Sub VariablesAreListedAndChangeTheGeneratedSize()
+        Dim dir As String = TempDir()
+        Dim pre As String = IO.Path.Combine(dir, "PreconfiguratiCAD")
+        IO.Directory.CreateDirectory(pre)
+        Dim file As String = IO.Path.Combine(pre, "rett.cpre")
+        IO.File.WriteAllText(file, "!VAR,L,100,Lunghezza" & vbCrLf & "!VAR,H,40" & vbCrLf & "!SAGOMA,0,0,L,0,L,H/2,0,H/2" & vbCrLf)
+        Dim scr As New dcScript(file)
+        Assert.Equal(New List(Of String) From {"L", "H"}, scr.GetVariables)
+        Assert.Equal("Lunghezza", scr.GetDesc("L"))
+        Assert.Equal("H", scr.GetDesc("H"))
+        Dim doc = New dcSagImpExp().Import(CreaPredefinita(dir, "rett", Sub(s) s.SetValue("L", "300")))
+        Dim b = Polylines(doc).Single.GetBounds
+        Assert.Equal(300.0F, b.Width)
+        Assert.Equal(20.0F, b.Height)
+        Assert.Equal("100", scr.GetDefvalue("L"))
+    End Sub
+
+    <Fact>
+    Public Sub ListGivesParentThenFoldersThenScripts()
+        Dim dir As String = TempDir()
+        Dim mgr As New PreConfigManager(dir)
+        Dim root As String = mgr.GetScriptDir
+        Dim sub1 As String = IO.Path.Combine(root, "b")
+        IO.Directory.CreateDirectory(IO.Path.Combine(sub1, "c"))
+        IO.File.WriteAllText(IO.Path.Combine(sub1, "z.cpre"), "!SAGOMA,0,0,1,0,1,1")
+        IO.File.WriteAllText(IO.Path.Combine(sub1, "a.cpre"), "!SAGOMA,0,0,1,0,1,1")
+        Dim items = mgr.list(sub1)
+        Assert.Equal({"..", "c", "a", "z"}, items.Select(Function(i) If(i.isParent, "..", i.name)).ToArray)
+        Assert.True(items(1).isDirectory)
+        Assert.Null(items(2).image)
+        Assert.Equal("a", items(2).script.Name)
+    End Sub
+End Class
