@@ -14,4 +14,153 @@ Public Class TorvoVexTests
         Assert.Equal(CheckState.Checked, grid.CellChecked(2, 0))
         Assert.Equal("T,Nome,,Alias" & vbCrLf & "M,Lung,,,,,,a|b,0,100,1", rg.SalvaRegola(Nothing))
     End Sub
+
+    <Fact>
+    Public Sub GridCellPropertiesRoundTripThroughCell()
+        Dim g As New ZalsalinDataGridView
+        g.Cols = 3
+        g.Rows = 3
+        g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpText, 1, 1) = "abc"
+        Assert.Equal("abc", g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpText, 1, 1))
+        g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpValue, 1, 2) = 12.5
+        Assert.Equal(12.5, g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpValue, 1, 2))
+        g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpChecked, 2, 1) = CheckState.Checked
+        Assert.Equal(CheckState.Checked, g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpChecked, 2, 1))
+        Dim payload As New Object
+        g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpData, 2, 2) = payload
+        Assert.Same(payload, g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpData, 2, 2))
+    End Sub
+
+    ''' <summary>Two text fields, edited through TextEditor rows.</summary>
+    Private Class Pair
+        Implements IBindableObject
+        Public Values As String() = {"uno", "due"}
+        Public Function Count() As Integer Implements IBindableObject.Count
+            Return 2
+        End Function
+        Public Function GetHeaderText(ByVal index As Integer) As Object Implements IBindableObject.GetHeaderText
+            Return "Campo " & index
+        End Function
+        Public Function GetValue(ByVal index As Integer) As Object Implements IBindableObject.GetValue
+            Return Values(index)
+        End Function
+        Public Function SetValue(ByVal index As Integer, ByVal value As Object) As Boolean Implements IBindableObject.SetValue
+            Values(index) = CStr(value)
+            Return True
+        End Function
+        Public Function ResolveCtrl(ByVal index As Integer) As BindableControl Implements IBindableObject.ResolveCtrl
+            Return New TextEditor
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub ViewerShowsARowPerFieldAndWritesEditsBack()
+        Dim obj As New Pair
+        Dim v As New BindableObjectViewer
+        v.BindableObject = obj
+        Dim rows = v.Controls.Find("pnlItems", True)(0).Controls.OfType(Of TextEditor).ToList
+        Assert.Equal(2, rows.Count)
+        Dim first = rows.Single(Function(r) CStr(r.BindableItem.GetValue()) = "uno")
+        Dim changed As BindableItem = Nothing
+        AddHandler v.ValueChanged, Sub(s, item) changed = item
+        first.BindableItem.SetValue("primo")
+        Assert.Equal("primo", obj.Values(0))
+        Assert.Same(first.BindableItem, changed)
+    End Sub
+
+    ''' <summary>Settings store of the test's own: a dictionary, translating to upper case.</summary>
+    Private Class Store
+        Implements IUILangStyleManager
+        Public Values As New Dictionary(Of String, Single)
+        Public Function beginRead() As Boolean Implements IUILangStyleManager.beginRead
+            Return True
+        End Function
+        Public Function endRead() As Boolean Implements IUILangStyleManager.endRead
+            Return True
+        End Function
+        Public Function beginWrite() As Boolean Implements IUILangStyleManager.beginWrite
+            Return True
+        End Function
+        Public Function endWrite() As Boolean Implements IUILangStyleManager.endWrite
+            Return True
+        End Function
+        Public Function read(ByVal key As String, ByVal defvalue As Integer) As Integer Implements IUILangStyleManager.read
+            Return If(Values.ContainsKey(key), CInt(Values(key)), defvalue)
+        End Function
+        Public Function read(ByVal key As String, ByVal defvalue As Single) As Single Implements IUILangStyleManager.read
+            Return If(Values.ContainsKey(key), Values(key), defvalue)
+        End Function
+        Public Function save(ByVal key As String, ByVal value As Integer) As Boolean Implements IUILangStyleManager.save
+            Values(key) = value
+            Return True
+        End Function
+        Public Function save(ByVal key As String, ByVal value As Single) As Boolean Implements IUILangStyleManager.save
+            Values(key) = value
+            Return True
+        End Function
+        Public Function translate(ByVal str As String) As String Implements IUILangStyleManager.translate
+            Return str.ToUpper
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub UIManagerTranslatesTextsAndKeepsTheSplitter()
+        Dim store As New Store
+        Dim f As New Form With {.Name = "F", .Size = New Size(400, 300), .Text = "finestra"}
+        Dim sc As New SplitContainer With {.Name = "sc", .Dock = DockStyle.Fill}
+        sc.Panel1.Controls.Add(New Label With {.Text = "etichetta"})
+        f.Controls.Add(sc)
+        Dim ui As New UIManager With {.Form = f, .Settings = store, .setSkin = False}
+        f.Show()
+        Assert.Equal("FINESTRA", f.Text)
+        Assert.Equal("ETICHETTA", sc.Panel1.Controls(0).Text)
+        sc.SplitterDistance = 100
+        Dim ratio As Single = 100.0F / sc.Width
+        f.Close()
+        Assert.Equal(ratio, store.Values.Values.Single, 3)
+
+        Dim f2 As New Form With {.Name = "F", .Size = New Size(400, 300)}
+        Dim sc2 As New SplitContainer With {.Name = "sc", .Dock = DockStyle.Fill}
+        f2.Controls.Add(sc2)
+        Dim ui2 As New UIManager With {.Form = f2, .Settings = store, .setSkin = False}
+        f2.Show()
+        Assert.InRange(sc2.SplitterDistance, 99, 101)
+        f2.Close()
+    End Sub
+
+    ''' <summary>Translation provider: rTrad(id, key).</summary>
+    Public Class Provider
+        Public Function rTrad(ByVal id As Integer, ByVal key As String) As String
+            Return If(key = "HA", "testo " & id, String.Empty)
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub TradEngineSetsControlTextsFromTheProvider()
+        Dim panel As New Panel
+        Dim b As New ZalsalinButton With {.Text = "prima", .TradIdText = 7}
+        Dim none As New ZalsalinButton With {.Text = "resta"}
+        panel.Controls.Add(b)
+        panel.Controls.Add(none)
+        Assert.True(New TradEngine(New Provider).TradControls(panel))
+        Assert.Equal("testo 7", b.Text)
+        Assert.Equal("resta", none.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ExpanderCollapsesAndExpandsItsControl()
+        Dim f As New Form
+        Dim target As New Panel
+        Dim ex As New ControlExpander With {.ControlToToggle = target}
+        f.Controls.Add(target)
+        f.Controls.Add(ex)
+        f.Show()
+        ex.Collapse()
+        Assert.True(ex.IsCollapsed)
+        Assert.False(target.Visible)
+        ex.Toggle()
+        Assert.False(ex.IsCollapsed)
+        Assert.True(target.Visible)
+        f.Close()
+    End Sub
 End Class
