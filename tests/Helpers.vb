@@ -21,14 +21,22 @@ Public Module Helpers
     End Sub
 
     ''' <summary>
-    ''' Answers the next message box with its default button, so a path that shows one can run.
+    ''' Answers message and input boxes with their default button, so a path that shows one can run.
     ''' </summary>
     Public Function AnswerMessageBoxes() As Timer
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
-                                   If f.GetType.Name.Contains("MessageBox") Then
-                                       If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.Close()
+                                   ' Mono's input box is a plain Form.
+                                   If f.GetType.Name.Contains("MessageBox") OrElse f.GetType Is GetType(Form) Then
+                                       Dim ok = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "OK" OrElse b.Text = "Yes")
+                                       If f.AcceptButton IsNot Nothing Then
+                                           f.AcceptButton.PerformClick()
+                                       ElseIf ok IsNot Nothing Then
+                                           ok.PerformClick()
+                                       Else
+                                           f.Close()
+                                       End If
                                    End If
                                Next
                            End Sub
