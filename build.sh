@@ -4,10 +4,10 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 g++ -O2 -shared -fPIC -o stubs/dausupport/libdausupport.so stubs/dausupport/dausupport.cpp -lpolyclipping
-dotnet build RenteZa.sln -nologo -v q
+dotnet build RenteZa.sln -c Release -nologo -v q
 export MONO_IOMAP=all
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-cd tests/bin/Debug/net48
+cd tests/bin/Release/net48
 set +e
 timeout 1800 xvfb-run -a mono "$runner" Tests.dll -noshadow 2>&1 | grep --line-buffered -v '^SendMessage' | tee /tmp/xunit-summary.txt
 rc=${PIPESTATUS[0]}
