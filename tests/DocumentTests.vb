@@ -123,6 +123,26 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
+    Public Sub DxfReplacesTheDrawingOrLiesBehindItAndIsCleared()
+        Dim src = Canvas("0,0,100,0,100,50,0,50")
+        Dim file As String = IO.Path.Combine(TempDir(), "bg.dxf")
+        Assert.True(New dcDxfImpExp().Export(file, src.Project, Nothing))
+
+        Dim replaced = Canvas("500,500,600,500,600,600")
+        Assert.True(replaced.ImportDXF(file))
+        Assert.Empty(Polylines(replaced.Project))
+        Assert.NotEmpty(replaced.Project.GetElemets.OfType(Of dcLine))
+
+        Dim kept = Canvas("500,500,600,500,600,600")
+        Assert.True(kept.ImportGhostDXF(file))
+        Assert.Single(Polylines(kept.Project))
+        Assert.True(kept.Project.Layers.Where(Function(l) l.Name.StartsWith("dxf_")).All(Function(l) l.Locked))
+        kept.Project.CmdEngine.deleteLayerLocked()
+        Assert.Empty(kept.Project.GetElemets.OfType(Of dcLine))
+        Assert.Single(Polylines(kept.Project))
+    End Sub
+
+    <Fact>
     Public Sub ExpressionsAreEvaluatedNatively()
         Assert.Equal(20.0F, Geometry.Calcola("10+5*2"))
         Assert.Equal(25.0F, Geometry.Calcola("100/4"))

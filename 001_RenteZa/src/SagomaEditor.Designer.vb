@@ -56,6 +56,7 @@ Partial Class SagomaEditor
         Me.btnPrimoPunto = New TorvoVex.ZalsalinButton
         Me.rbPositiva = New System.Windows.Forms.RadioButton
         Me.rbNegativa = New System.Windows.Forms.RadioButton
+        Me.chkRaccPrec = New System.Windows.Forms.CheckBox
         Me.SuspendLayout()
         '
         'Label1
@@ -176,11 +177,19 @@ Partial Class SagomaEditor
         '
         Me.btnRaccorda.Location = New System.Drawing.Point(3, 232)
         Me.btnRaccorda.Name = "btnRaccorda"
-        Me.btnRaccorda.Size = New System.Drawing.Size(188, 24)
+        Me.btnRaccorda.Size = New System.Drawing.Size(90, 24)
         Me.btnRaccorda.TabIndex = 13
         Me.btnRaccorda.Text = "Raccorda"
         Me.btnRaccorda.ForeColor = System.Drawing.Color.Blue
         Me.btnRaccorda.UseVisualStyleBackColor = True
+        '
+        'chkRaccPrec
+        '
+        Me.chkRaccPrec.Location = New System.Drawing.Point(96, 232)
+        Me.chkRaccPrec.Name = "chkRaccPrec"
+        Me.chkRaccPrec.Size = New System.Drawing.Size(95, 24)
+        Me.chkRaccPrec.TabIndex = 99
+        Me.chkRaccPrec.Text = "Raccorda con prec."
         '
         'lblRaggio
         '
@@ -376,6 +385,7 @@ Partial Class SagomaEditor
         Me.Controls.Add(Me.lblOffsetSpezza)
         Me.Controls.Add(Me.txOffsetSpezza)
         Me.Controls.Add(Me.btnRaccorda)
+        Me.Controls.Add(Me.chkRaccPrec)
         Me.Controls.Add(Me.lblRaggio)
         Me.Controls.Add(Me.txRaggio)
         Me.Controls.Add(Me.btnDiagonale)
@@ -417,6 +427,7 @@ Partial Class SagomaEditor
     Friend WithEvents lblOffsetSpezza As System.Windows.Forms.Label
     Friend WithEvents txOffsetSpezza As System.Windows.Forms.TextBox
     Friend WithEvents btnRaccorda As TorvoVex.ZalsalinButton
+    Friend WithEvents chkRaccPrec As System.Windows.Forms.CheckBox
     Friend WithEvents lblRaggio As System.Windows.Forms.Label
     Friend WithEvents txRaggio As System.Windows.Forms.TextBox
     Friend WithEvents btnDiagonale As TorvoVex.ZalsalinButton

@@ -15,7 +15,7 @@ Public Class SagomaEditor
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        For Each c As Control In New Control() {lblInfo, lblHints, btnElimina, lblTipo, rbSegmento, rbArco, lblBordo, btnSpezza, chkCurva, lblOffsetSpezza, btnRaccorda, lblRaggio, btnDiagonale, lblDistanza, btnClona, lblOffset, btnSposta, lblDx, lblDy, lblSpecchia, btnOrizzontale, btnVerticale, btnCentro, btnPrimoPunto, rbPositiva, rbNegativa}
+        For Each c As Control In New Control() {lblInfo, lblHints, btnElimina, lblTipo, rbSegmento, rbArco, lblBordo, btnSpezza, chkCurva, lblOffsetSpezza, btnRaccorda, chkRaccPrec, lblRaggio, btnDiagonale, lblDistanza, btnClona, lblOffset, btnSposta, lblDx, lblDy, lblSpecchia, btnOrizzontale, btnVerticale, btnCentro, btnPrimoPunto, rbPositiva, rbNegativa}
             c.Text = dcGlob.trad(c.Text)
         Next
         lblHints.Text = dcGlob.trad("- mouse click + tasto ctrl per selezionare tutta la sagoma da un punto del poligono") & vbCrLf & dcGlob.trad("- mouse click + tasto alt per spostare o selezionare punto di riferimento sagoma")
@@ -104,18 +104,28 @@ Public Class SagomaEditor
         If mCad.Project.CmdEngine.BreakPolygon(s.Index1, s.Index2, mPoly, chkCurva.Checked, dcGlob.str2mis(txOffsetSpezza.Text)) Then done("Spezza")
     End Sub
 
+    ''' <summary>
+    ''' The vertex to fillet: with a side selected, its end point, or its start point when
+    ''' "Raccorda con prec." is checked.
+    ''' </summary>
+    Private Function filletIndex() As Integer
+        Dim s As SelectionContext = mPoly.Selected
+        If s.sType = ContainsResult.SelType.Line AndAlso Not chkRaccPrec.Checked Then Return s.Index2
+        Return selectedIndex()
+    End Function
+
     Private Sub btnRaccorda_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRaccorda.Click
-        If Not canEdit() OrElse selectedIndex() < 0 Then Return
+        If Not canEdit() OrElse filletIndex() < 0 Then Return
         Dim r As Single = dcGlob.str2mis(txRaggio.Text)
         If r <= 0 Then
             dcGlob.messageBox(Me, "Raggio non valido", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
-        If Not mPoly.CanRaccorda(selectedIndex()) Then
+        If Not mPoly.CanRaccorda(filletIndex()) Then
             dcGlob.messageBox(Me, "Impossibile raccordare questo punto", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
-        mCad.Project.CmdEngine.Raccorda(mPoly, selectedIndex(), r)
+        mCad.Project.CmdEngine.Raccorda(mPoly, filletIndex(), r)
         done("Raccorda")
     End Sub
 
