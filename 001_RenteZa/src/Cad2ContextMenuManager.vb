@@ -16,7 +16,7 @@ Public Class Cad2ContextMenuManager
       mEnabled = Value
     End Set
   End Property
-  Public Property exportScriptEnabled() As Boolean Implements IContextMenuManager.exportScriptEnabled
+  Public Overridable Property exportScriptEnabled() As Boolean Implements IContextMenuManager.exportScriptEnabled
     Get
       Return False
     End Get
@@ -27,7 +27,7 @@ Public Class Cad2ContextMenuManager
   ''' Returns False without showing anything when disabled. The owner is stored here because the
   ''' click handlers use it.
   ''' </summary>
-  Public Function show(ByVal owner As CadPanel, ByVal location As System.Drawing.Point, ByVal realLocation As System.Drawing.PointF) As Boolean Implements IContextMenuManager.show
+  Public Overridable Function show(ByVal owner As CadPanel, ByVal location As System.Drawing.Point, ByVal realLocation As System.Drawing.PointF) As Boolean Implements IContextMenuManager.show
     If Not mEnabled Then Return False
     mOwner = owner
     Dim el As IdcElement = owner.Project.GetFirstSelected

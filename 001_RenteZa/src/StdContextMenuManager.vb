@@ -1,27 +1,15 @@
 ''' <summary>
-''' CadPanel's default right-click menu: Copia and Incolla as in Cad2ContextMenuManager, and, when
-''' exportScriptEnabled is on, an item that asks the owner to save the drawing as a script.
+''' CadPanel's default right-click menu: Cad2ContextMenuManager's Copia and Incolla, plus an item
+''' that, when exportScriptEnabled is on, asks the owner to save the drawing as a script.
 ''' </summary>
 Public Class StdContextMenuManager
-  Implements IContextMenuManager
+  Inherits Cad2ContextMenuManager
 
-  Private mEnabled As Boolean = True
   Private mExportScriptEnabled As Boolean = False
-  Public ReadOnly Property Menu() As System.Windows.Forms.ContextMenuStrip
-    Get
-      Return mMenu
-    End Get
-  End Property
-  Private mMenu As New ContextMenuStrip
-  Public Property enabled() As Boolean
-    Get
-      Return mEnabled
-    End Get
-    Set(ByVal Value As Boolean)
-      mEnabled = Value
-    End Set
-  End Property
-  Public Property exportScriptEnabled() As Boolean Implements IContextMenuManager.exportScriptEnabled
+  Private WithEvents mScript As ToolStripItem = Menu.Items.Add(dcGlob.trad("Script"))
+  Private mOwner As CadPanel
+
+  Public Overrides Property exportScriptEnabled() As Boolean
     Get
       Return mExportScriptEnabled
     End Get
@@ -29,42 +17,12 @@ Public Class StdContextMenuManager
       mExportScriptEnabled = Value
     End Set
   End Property
-  Public Function show(ByVal owner As CadPanel, ByVal location As System.Drawing.Point, ByVal realLocation As System.Drawing.PointF) As Boolean Implements IContextMenuManager.show
-    If Not mEnabled Then Return False
+
+  Public Overrides Function show(ByVal owner As CadPanel, ByVal location As System.Drawing.Point, ByVal realLocation As System.Drawing.PointF) As Boolean
     mOwner = owner
-    Dim el As IdcElement = owner.Project.GetFirstSelected
-    If Not el Is Nothing Then
-      mCopy.Enabled = True
-      mCopy.Tag = el
-    Else
-      mCopy.Enabled = False
-    End If
     mScript.Visible = mExportScriptEnabled
-    mMenu.Show(owner, location)
-    Return True
+    Return MyBase.show(owner, location, realLocation)
   End Function
-
-  Private WithEvents mCopy As ToolStripItem = mMenu.Items.Add(dcGlob.trad("Copia"))
-  Private WithEvents mPaste As ToolStripItem = mMenu.Items.Add(dcGlob.trad("Incolla"))
-  Private WithEvents mScript As ToolStripItem = mMenu.Items.Add(dcGlob.trad("Script"))
-  Private mOwner As CadPanel
-  Private Sub mPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mPaste.Click
-    Try
-      mOwner.Project.CmdEngine.Paste()
-      mOwner.Refresh()
-    Catch ex As Exception
-      Windows.Forms.MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-    End Try
-  End Sub
-
-  Private Sub mCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mCopy.Click
-    Try
-      mOwner.Project.CmdEngine.Copy()
-      mOwner.Refresh()
-    Catch ex As Exception
-      Windows.Forms.MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-    End Try
-  End Sub
 
   Private Sub mScript_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mScript.Click
     mOwner.raiseScriptToolStripMenuItemClickEvent()
