@@ -30,6 +30,25 @@ Public Class Crea2Tests
     End Sub
 
     <Fact>
+    Public Sub ShowOpensTheEditorAndHandsTheShapeBack()
+        Dim dir As String = TempDir()
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f In Application.OpenForms.OfType(Of FrmCad2).ToArray
+                                   f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Dim cod As String = "S2", sagoma As String = "0,0,80,0,80,40,0,40", info As String = Nothing
+        Dim res As String = New Crea2().show(cod, sagoma, info, dir, dir, String.Empty, 0, String.Empty)
+        t.Stop()
+        Assert.Equal(res, sagoma)
+        Assert.Equal(New SizeF(80, 40), Polylines(New dcSagImpExp().Import(sagoma)).Single.GetBounds.Size)
+        Assert.Equal(",,,", info)
+        Assert.True(IO.File.Exists(IO.Path.Combine(dir, "S2.jcad")))
+    End Sub
+
+    <Fact>
     Public Sub DrawingMembersFailBeforeNewcadAndAfterTermina()
         Dim c As New Crea2
         Assert.False(c.cadAddSagome("0,0,1,0,1,1"))
