@@ -56,6 +56,8 @@ Public Class SagomaEditorTests
         Press("btnRaccorda", "txRaggio", "10")
         Assert.True(Poly.PointsCount > 4)
         Assert.Contains(Enumerable.Range(0, Poly.PointsCount), Function(i) Poly.PointType(i) = PointTypes.Arc)
+        mCad.Undo()
+        Assert.Equal(4, Poly.PointsCount)
         mForm.Close()
     End Sub
 
@@ -74,6 +76,8 @@ Public Class SagomaEditorTests
         SelectPart(ContainsResult.SelType.All, -1, -1)
         DirectCast(mEditor.Controls.Find("rbNegativa", True)(0), RadioButton).Checked = True
         Assert.True(Poly.IsForo)
+        mCad.Undo()
+        Assert.False(Poly.IsForo)
         mForm.Close()
     End Sub
 End Class

@@ -77,6 +77,7 @@ Partial Class SagomaEditor
         Me.lblInfo.Location = New System.Drawing.Point(3, 22)
         Me.lblInfo.Name = "lblInfo"
         Me.lblInfo.Size = New System.Drawing.Size(188, 16)
+        Me.lblInfo.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lblInfo.TabIndex = 1
         Me.lblInfo.Text = "Informazioni"
         Me.lblInfo.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
@@ -86,6 +87,7 @@ Partial Class SagomaEditor
         Me.lblHints.Location = New System.Drawing.Point(3, 42)
         Me.lblHints.Name = "lblHints"
         Me.lblHints.Size = New System.Drawing.Size(188, 56)
+        Me.lblHints.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lblHints.TabIndex = 2
         Me.lblHints.Text = ""
         '
@@ -120,6 +122,7 @@ Partial Class SagomaEditor
         Me.rbArco.Location = New System.Drawing.Point(143, 130)
         Me.rbArco.Name = "rbArco"
         Me.rbArco.Size = New System.Drawing.Size(50, 20)
+        Me.rbArco.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.rbArco.TabIndex = 6
         Me.rbArco.Text = "Arco"
         '
@@ -136,6 +139,7 @@ Partial Class SagomaEditor
         Me.cmbBordo.Location = New System.Drawing.Point(55, 154)
         Me.cmbBordo.Name = "cmbBordo"
         Me.cmbBordo.Size = New System.Drawing.Size(136, 21)
+        Me.cmbBordo.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmbBordo.TabIndex = 8
         Me.cmbBordo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         '
@@ -170,6 +174,7 @@ Partial Class SagomaEditor
         Me.txOffsetSpezza.Location = New System.Drawing.Point(76, 207)
         Me.txOffsetSpezza.Name = "txOffsetSpezza"
         Me.txOffsetSpezza.Size = New System.Drawing.Size(115, 21)
+        Me.txOffsetSpezza.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txOffsetSpezza.TabIndex = 12
         Me.txOffsetSpezza.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
@@ -188,6 +193,7 @@ Partial Class SagomaEditor
         Me.chkRaccPrec.Location = New System.Drawing.Point(96, 232)
         Me.chkRaccPrec.Name = "chkRaccPrec"
         Me.chkRaccPrec.Size = New System.Drawing.Size(95, 24)
+        Me.chkRaccPrec.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.chkRaccPrec.TabIndex = 99
         Me.chkRaccPrec.Text = "Raccorda con prec."
         '
@@ -204,6 +210,7 @@ Partial Class SagomaEditor
         Me.txRaggio.Location = New System.Drawing.Point(76, 260)
         Me.txRaggio.Name = "txRaggio"
         Me.txRaggio.Size = New System.Drawing.Size(115, 21)
+        Me.txRaggio.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txRaggio.TabIndex = 15
         Me.txRaggio.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
@@ -212,6 +219,7 @@ Partial Class SagomaEditor
         Me.btnDiagonale.Location = New System.Drawing.Point(3, 285)
         Me.btnDiagonale.Name = "btnDiagonale"
         Me.btnDiagonale.Size = New System.Drawing.Size(188, 24)
+        Me.btnDiagonale.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnDiagonale.TabIndex = 16
         Me.btnDiagonale.Text = "Raccorda diagonale"
         Me.btnDiagonale.ForeColor = System.Drawing.Color.Blue
@@ -230,6 +238,7 @@ Partial Class SagomaEditor
         Me.txDistanza.Location = New System.Drawing.Point(76, 313)
         Me.txDistanza.Name = "txDistanza"
         Me.txDistanza.Size = New System.Drawing.Size(115, 21)
+        Me.txDistanza.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txDistanza.TabIndex = 18
         Me.txDistanza.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
@@ -238,6 +247,7 @@ Partial Class SagomaEditor
         Me.btnClona.Location = New System.Drawing.Point(3, 338)
         Me.btnClona.Name = "btnClona"
         Me.btnClona.Size = New System.Drawing.Size(188, 24)
+        Me.btnClona.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnClona.TabIndex = 19
         Me.btnClona.Text = "Clona"
         Me.btnClona.ForeColor = System.Drawing.Color.Blue
@@ -256,6 +266,7 @@ Partial Class SagomaEditor
         Me.txOffset.Location = New System.Drawing.Point(76, 366)
         Me.txOffset.Name = "txOffset"
         Me.txOffset.Size = New System.Drawing.Size(115, 21)
+        Me.txOffset.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txOffset.TabIndex = 21
         Me.txOffset.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
@@ -264,6 +275,7 @@ Partial Class SagomaEditor
         Me.btnSposta.Location = New System.Drawing.Point(3, 391)
         Me.btnSposta.Name = "btnSposta"
         Me.btnSposta.Size = New System.Drawing.Size(188, 24)
+        Me.btnSposta.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnSposta.TabIndex = 22
         Me.btnSposta.Text = "Sposta"
         Me.btnSposta.ForeColor = System.Drawing.Color.Blue
@@ -298,6 +310,7 @@ Partial Class SagomaEditor
         Me.txDy.Location = New System.Drawing.Point(143, 419)
         Me.txDy.Name = "txDy"
         Me.txDy.Size = New System.Drawing.Size(48, 21)
+        Me.txDy.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txDy.TabIndex = 26
         Me.txDy.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
@@ -306,6 +319,7 @@ Partial Class SagomaEditor
         Me.lblSpecchia.Location = New System.Drawing.Point(3, 444)
         Me.lblSpecchia.Name = "lblSpecchia"
         Me.lblSpecchia.Size = New System.Drawing.Size(188, 16)
+        Me.lblSpecchia.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lblSpecchia.TabIndex = 27
         Me.lblSpecchia.Text = "Specchia"
         Me.lblSpecchia.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
@@ -325,6 +339,7 @@ Partial Class SagomaEditor
         Me.btnVerticale.Location = New System.Drawing.Point(98, 464)
         Me.btnVerticale.Name = "btnVerticale"
         Me.btnVerticale.Size = New System.Drawing.Size(93, 24)
+        Me.btnVerticale.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnVerticale.TabIndex = 29
         Me.btnVerticale.Text = "Verticalmente"
         Me.btnVerticale.ForeColor = System.Drawing.Color.Blue
@@ -335,6 +350,7 @@ Partial Class SagomaEditor
         Me.btnCentro.Location = New System.Drawing.Point(3, 492)
         Me.btnCentro.Name = "btnCentro"
         Me.btnCentro.Size = New System.Drawing.Size(188, 24)
+        Me.btnCentro.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnCentro.TabIndex = 30
         Me.btnCentro.Text = "Riferimento in Centro"
         Me.btnCentro.ForeColor = System.Drawing.Color.Blue
@@ -345,6 +361,7 @@ Partial Class SagomaEditor
         Me.btnPrimoPunto.Location = New System.Drawing.Point(3, 520)
         Me.btnPrimoPunto.Name = "btnPrimoPunto"
         Me.btnPrimoPunto.Size = New System.Drawing.Size(188, 24)
+        Me.btnPrimoPunto.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnPrimoPunto.TabIndex = 31
         Me.btnPrimoPunto.Text = "Imposta primo punto"
         Me.btnPrimoPunto.ForeColor = System.Drawing.Color.Blue
@@ -363,6 +380,7 @@ Partial Class SagomaEditor
         Me.rbNegativa.Location = New System.Drawing.Point(98, 548)
         Me.rbNegativa.Name = "rbNegativa"
         Me.rbNegativa.Size = New System.Drawing.Size(90, 20)
+        Me.rbNegativa.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.rbNegativa.TabIndex = 33
         Me.rbNegativa.Text = "Negativa"
         '

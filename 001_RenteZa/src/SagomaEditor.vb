@@ -77,10 +77,17 @@ Public Class SagomaEditor
     End Function
 
     ''' <summary>
-    ''' Undo point, repaint and focus back to the drawing, as the other editors do.
+    ''' Undo point for the edits made on the shape directly; the engine's own commands push theirs
+    ''' through their Before* events.
     ''' </summary>
-    Private Sub done(ByVal msg As String)
+    Private Sub before(ByVal msg As String)
         mCad.pushContext(dcGlob.trad(msg))
+    End Sub
+
+    ''' <summary>
+    ''' Repaint, read the selection again and give the focus back to the drawing.
+    ''' </summary>
+    Private Sub done()
         mCad.Refresh()
         setSelection(mCad, mDocument)
         mCad.Focus()
@@ -88,20 +95,23 @@ Public Class SagomaEditor
 
     Private Sub rbTipo_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rbArco.CheckedChanged
         If Not canEdit() OrElse selectedIndex() < 0 Then Return
-        If mPoly.SetPointType(selectedIndex(), If(rbArco.Checked, PointTypes.Arc, PointTypes.Point)) Then done("Tipo punto")
+        before("Tipo punto")
+        mPoly.SetPointType(selectedIndex(), If(rbArco.Checked, PointTypes.Arc, PointTypes.Point))
+        done()
     End Sub
 
     Private Sub cmbBordo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbBordo.SelectedIndexChanged
         If Not canEdit() OrElse selectedIndex() < 0 Then Return
+        before("Bordo")
         mPoly.BrColorLabel(selectedIndex()) = CStr(cmbBordo.SelectedItem)
-        done("Bordo")
+        done()
     End Sub
 
     Private Sub btnSpezza_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSpezza.Click
         If Not canEdit() Then Return
         Dim s As SelectionContext = mPoly.Selected
         If s.sType <> ContainsResult.SelType.Line Then Return
-        If mCad.Project.CmdEngine.BreakPolygon(s.Index1, s.Index2, mPoly, chkCurva.Checked, dcGlob.str2mis(txOffsetSpezza.Text)) Then done("Spezza")
+        If mCad.Project.CmdEngine.BreakPolygon(s.Index1, s.Index2, mPoly, chkCurva.Checked, dcGlob.str2mis(txOffsetSpezza.Text)) Then done()
     End Sub
 
     ''' <summary>
@@ -126,7 +136,7 @@ Public Class SagomaEditor
             Return
         End If
         mCad.Project.CmdEngine.Raccorda(mPoly, filletIndex(), r)
-        done("Raccorda")
+        done()
     End Sub
 
     Private Sub btnDiagonale_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDiagonale.Click
@@ -141,19 +151,20 @@ Public Class SagomaEditor
             Return
         End If
         mCad.Project.CmdEngine.Diagonale(mPoly, selectedIndex(), d, d)
-        done("Raccorda diagonale")
+        done()
     End Sub
 
     Private Sub btnClona_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClona.Click
         If Not canEdit() Then Return
         Dim res As dcPolyline = Nothing
-        If mCad.Project.CmdEngine.Inflate(mPoly, dcGlob.str2mis(txOffset.Text), res) Then done("Clona")
+        If mCad.Project.CmdEngine.Inflate(mPoly, dcGlob.str2mis(txOffset.Text), res) Then done()
     End Sub
 
     Private Sub btnSposta_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSposta.Click
         If Not canEdit() Then Return
+        before("Sposta sagoma")
         mPoly.Move(New MoveContext(0, MoveContext.RaccordTypes.none), New PointF(dcGlob.str2mis(txDx.Text), dcGlob.str2mis(txDy.Text)))
-        done("Sposta sagoma")
+        done()
     End Sub
 
     Private Sub btnSpecchia_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOrizzontale.Click, btnVerticale.Click
@@ -166,27 +177,30 @@ Public Class SagomaEditor
         Else
             mCad.Project.CmdEngine.Mirror(c, New PointF(c.X + 1, c.Y), mPoly)
         End If
-        done("Specchia")
+        done()
     End Sub
 
     Private Sub btnCentro_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCentro.Click
         If Not canEdit() Then Return
         Dim r As RectangleF = mPoly.GetBounds
+        before("Riferimento in Centro")
         mPoly.setOrigin(New PointF(r.X + r.Width / 2, r.Y + r.Height / 2))
-        done("Riferimento in Centro")
+        done()
     End Sub
 
     Private Sub btnPrimoPunto_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPrimoPunto.Click
         If Not canEdit() OrElse selectedIndex() < 0 Then Return
+        before("Imposta primo punto")
         mPoly.setFirstPoint(selectedIndex())
         mPoly.Selected = SelectionContext.Empty
-        done("Imposta primo punto")
+        done()
     End Sub
 
     Private Sub rbForo_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rbNegativa.CheckedChanged
         If Not canEdit() Then Return
+        before(If(rbNegativa.Checked, "Negativa", "Positiva"))
         mPoly.IsForo = rbNegativa.Checked
-        done(If(rbNegativa.Checked, "Negativa", "Positiva"))
+        done()
     End Sub
 
     Private Sub btnElimina_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnElimina.Click
@@ -199,6 +213,6 @@ Public Class SagomaEditor
             mPoly.Selected = s
         End If
         mCad.Project.CmdEngine.Remove(mPoly)
-        done("Elimina")
+        done()
     End Sub
 End Class
