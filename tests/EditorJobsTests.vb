@@ -97,6 +97,19 @@ Public Class EditorJobsTests
     End Sub
 
     <Fact>
+    Public Sub CopyPasteAndAShapeStringFromTheClipboard()
+        Dim cad = Canvas("0,0,100,0,100,50,0,50")
+        Dim pl = Polylines(cad.Project).Single
+        cad.Project.CmdEngine.SelectElement(pl)
+        cad.Project.CmdEngine.Copy()
+        Assert.True(cad.Project.CmdEngine.Paste())
+        Assert.Contains(Polylines(cad.Project), Function(p) Point.Round(p.GetBounds.Location) = New Point(10, 10))
+        Clipboard.SetText("!SAGOMA,0,0,30,0,30,30")
+        Assert.True(cad.Project.CmdEngine.Paste())
+        Assert.Contains(Polylines(cad.Project), Function(p) Rectangle.Round(p.GetBounds) = New Rectangle(10, 10, 30, 30))
+    End Sub
+
+    <Fact>
     Public Sub BordersAreWrittenToInfoSagAndReadBack()
         Dim cad = Canvas("0,0,100,0,100,50,0,50")
         Polylines(cad.Project).Single.BrColorLabel(0) = "B1"

@@ -924,7 +924,7 @@ End Function
             Dim txt As String
             txt = My.Computer.Clipboard.GetText
             If (Not (txt Is Nothing)) AndAlso txt.Length > 0 Then
-                txt = txt.Replace("!SAGOMA", "")
+                txt = txt.Replace("!SAGOMA,", "")
                 Dim imp As New dcSagImpExp
                 Dim d As dcDocument = imp.Import(txt)
                 If d Is Nothing Then
