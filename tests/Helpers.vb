@@ -44,6 +44,10 @@ Public Module Helpers
         Return t
     End Function
 
+    Public Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
+    End Function
+
     Public Function Polylines(ByVal doc As dcDocument) As List(Of dcPolyline)
         Dim res As New List(Of dcPolyline)
         Dim en As New dcEnumerator(doc)

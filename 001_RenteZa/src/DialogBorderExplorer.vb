@@ -112,7 +112,7 @@ Public Class DialogBorderExplorer
     ''' close reasons still close the form.
     ''' </summary>
     Private Sub Dialog_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult = Windows.Forms.DialogResult.None Then
             e.Cancel = True
             Me.Hide()
         End If

@@ -81,7 +81,7 @@ Public Class DialogCircle
     ''' Closing from the title bar only hides the form, which keeps it reusable.
     ''' </summary>
     Private Sub DialogCircle_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If (e.CloseReason = Windows.Forms.CloseReason.UserClosing) Then
+        If (e.CloseReason = Windows.Forms.CloseReason.UserClosing) AndAlso Me.DialogResult = Windows.Forms.DialogResult.None Then
             e.Cancel = True
             Me.Hide()
         End If

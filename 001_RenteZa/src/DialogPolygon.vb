@@ -44,7 +44,7 @@ Public Class DialogPolygon
     ''' closes for other reasons proceed.
     ''' </summary>
     Private Sub DialogPolygon_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult = Windows.Forms.DialogResult.None Then
             e.Cancel = True
             Me.Hide()
         End If

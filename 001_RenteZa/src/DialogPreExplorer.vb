@@ -101,7 +101,7 @@ Public Class DialogPreExplorer
     ''' again.
     ''' </summary>
     Private Sub Dialog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult = Windows.Forms.DialogResult.None Then
             e.Cancel = True
             Me.Hide()
         End If

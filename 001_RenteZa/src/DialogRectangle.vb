@@ -15,7 +15,7 @@ Public Class DialogRectangle
     Private Sub DialogCircle_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Only a user close is turned into a hide, so the instance survives for the next
         ' showDialog. Other close reasons go through.
-        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
+        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing AndAlso Me.DialogResult = Windows.Forms.DialogResult.None Then
             e.Cancel = True    'do not allow this form to close
             Hide()        'instead just hide it
         End If

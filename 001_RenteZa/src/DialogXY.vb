@@ -74,7 +74,7 @@ Public Class DialogXY
 
     Private Sub Dialog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Only a user close becomes a hide. Other close reasons let the form close.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult = Windows.Forms.DialogResult.None Then
             e.Cancel = True
             Me.Hide()
         End If

@@ -70,7 +70,7 @@ Public Partial Class Crea2
     ''' untranslated labels still show their source text.
     ''' </summary>
     Public Shared Function trad(ByVal str As String) As String
-        If sDicLang.ContainsKey(str) Then
+        If str IsNot Nothing AndAlso sDicLang.ContainsKey(str) Then
             Dim value = rTrad(sDicLang.Item(str))
             If value.Length > 0 Then Return value.Replace("\n", vbNewLine)
         End If
