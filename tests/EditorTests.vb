@@ -28,6 +28,25 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub ScaleXRescalesTheImageToTheTypedMeasure()
+        Dim cad = Canvas("0,0,100,0,100,50,0,50")
+        Dim file As String = IO.Path.Combine(TempDir(), "img.png")
+        Using b As New Bitmap(20, 10)
+            b.Save(file, Imaging.ImageFormat.Png)
+        End Using
+        Dim lay = cad.Project.getLayer0
+        Dim img As New dcImage(New PointF(0, 0), file, lay)
+        lay.Elements.Add(img)
+        Dim before As Single = img.scalax
+        Assert.True(cad.StartScalaImage())
+        Click(cad, New PointF(0, 0))
+        Dim t = AnswerMessageBoxes()
+        Click(cad, New PointF(200, 0))
+        t.Stop()
+        Assert.Equal(before * 5, img.scalax, 3)
+    End Sub
+
+    <Fact>
     Public Sub CanvasMenuWithScriptExportRaisesTheScriptItem()
         Dim f As New Form
         Dim cad = Canvas("0,0,100,0,100,50,0,50")
