@@ -23,18 +23,7 @@ Public Class DxfDocument
         If Not Layers.Exists(Function(l) String.Equals(l.Name, entity.Layer.Name, StringComparison.OrdinalIgnoreCase)) Then
             Layers.Add(New Layer(entity.Layer.Name))
         End If
-        mEntities.Add(entity)
-        If TypeOf entity Is Line Then
-            Lines.Add(entity)
-        ElseIf TypeOf entity Is Arc Then
-            Arcs.Add(entity)
-        ElseIf TypeOf entity Is Circle Then
-            Circles.Add(entity)
-        ElseIf TypeOf entity Is LwPolyline Then
-            LightWeightPolyline.Add(entity)
-        ElseIf TypeOf entity Is Polyline Then
-            Polylines.Add(entity)
-        End If
+        Add(entity, Nothing)
     End Sub
 
 #Region " Save "
