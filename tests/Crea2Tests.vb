@@ -42,7 +42,7 @@ Public Class Crea2Tests
         Dim cod As String = "S2", sagoma As String = "0,0,80,0,80,40,0,40", info As String = Nothing
         Dim res As String = New Crea2().show(cod, sagoma, info, dir, dir, String.Empty, 0, String.Empty)
         t.Stop()
-        Assert.Equal(res, sagoma)
+        Assert.Equal(sagoma, res)
         Assert.Equal(New SizeF(80, 40), Polylines(New dcSagImpExp().Import(sagoma)).Single.GetBounds.Size)
         Assert.Equal(",,,", info)
         Assert.True(IO.File.Exists(IO.Path.Combine(dir, "S2.jcad")))

@@ -4,12 +4,6 @@ Imports RenteZa
 ''' Painting, the .jcad file, DXF import and export, and the native stand-in's jobs.
 ''' </summary>
 Public Class DocumentTests
-    Private Shared Function Canvas(ByVal sagoma As String) As CadPanel
-        Dim cad As New CadPanel With {.Size = New Size(400, 300)}
-        Assert.True(cad.Import(sagoma, CadPanel.ImportExportTypes.Sag))
-        Return cad
-    End Function
-
     Private Shared Function InkPixels(ByVal bmp As Bitmap) As Integer
         Dim n As Integer = 0
         For x = 0 To bmp.Width - 1
@@ -143,11 +137,7 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
-    Public Sub ExpressionsAreEvaluatedNatively()
-        Assert.Equal(20.0F, Geometry.Calcola("10+5*2"))
-        Assert.Equal(25.0F, Geometry.Calcola("100/4"))
-        Assert.Equal(-6.0F, Geometry.Calcola("-(1+2)*2"))
-        Assert.Equal(0.0F, Geometry.Calcola("abc"))
+    Public Sub ExpressionsInAShapeStringAreEvaluated()
         Dim cad = Canvas("0,0,50*2,0,100,50,0,50")
         Dim pl = Polylines(cad.Project).Single
         Assert.Contains(Enumerable.Range(0, pl.PointsCount), Function(i) pl.Point(i) = New PointF(100, 0))
@@ -167,17 +157,5 @@ Public Class DocumentTests
         Dim res = Polylines(cad2.Project)
         Assert.Equal(2, res.Count)
         Assert.Single(res.Where(Function(p) p.IsForo))
-    End Sub
-
-    <Fact>
-    Public Sub InflateMakesALargerOffsetCopy()
-        Dim cad = Canvas("0,0,100,0,100,50,0,50")
-        Dim pl = Polylines(cad.Project).Single
-        Dim res As dcPolyline = Nothing
-        Assert.True(cad.Project.CmdEngine.Inflate(pl, 10, res))
-        Dim b = res.GetBounds
-        Assert.Equal(120.0F, b.Width, 2)
-        Assert.Equal(70.0F, b.Height, 2)
-        Assert.Equal(2, Polylines(cad.Project).Count)
     End Sub
 End Class

@@ -6,20 +6,6 @@ Imports RenteZa
 ''' import/export classes, as FrmCad2 and FrmCad call them.
 ''' </summary>
 Public Class EditorJobsTests
-    Private Shared Function Canvas(ByVal sagoma As String) As CadPanel
-        Dim cad As New CadPanel With {.Size = New Size(400, 300)}
-        Assert.True(cad.Import(sagoma, CadPanel.ImportExportTypes.Sag))
-        Return cad
-    End Function
-
-    Private Shared Sub Click(ByVal cad As CadPanel, ByVal p As PointF)
-        Dim chk = cad.Project.CmdEngine.GetChecker(cad.Painter.Zoom, False)
-        Dim r As New RectangleF(-1000, -1000, 2000, 2000)
-        cad.Project.CmdEngine.MouseMove(p, r, chk, MouseButtons.None, False, True, False)
-        cad.Project.CmdEngine.MouseDown(p, r, chk, MouseButtons.Left, False, True, False)
-        cad.Project.CmdEngine.MouseUp(p, r, chk, MouseButtons.Left, False, True)
-    End Sub
-
     <Fact>
     Public Sub ShapeStringAndESagTextGoOutAndComeBack()
         Dim cad = Canvas("0,0,100,0,A20,100,50,50,75,0,50,FO,20,10,40,10,40,30,20,30")

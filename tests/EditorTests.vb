@@ -4,18 +4,6 @@ Imports RenteZa
 ''' The canvas commands and side editors as the forms call them.
 ''' </summary>
 Public Class EditorTests
-    Private Shared Function Canvas(ByVal sagoma As String) As CadPanel
-        Dim cad As New CadPanel With {.Size = New Size(400, 300)}
-        Assert.True(cad.Import(sagoma, CadPanel.ImportExportTypes.Sag))
-        Return cad
-    End Function
-
-    Private Shared Sub Click(ByVal cad As CadPanel, ByVal p As PointF)
-        Dim chk = cad.Project.CmdEngine.GetChecker(cad.Painter.Zoom, False)
-        cad.Project.CmdEngine.MouseDown(p, New RectangleF(-1000, -1000, 2000, 2000), chk, MouseButtons.Left, False, True, False)
-        cad.Project.CmdEngine.MouseUp(p, New RectangleF(-1000, -1000, 2000, 2000), chk, MouseButtons.Left, False, True)
-    End Sub
-
     <Fact>
     Public Sub ZoomWindowFramesTheDraggedRectangle()
         Dim cad = Canvas("0,0,100,0,100,50,0,50")

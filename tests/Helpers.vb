@@ -48,6 +48,26 @@ Public Module Helpers
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
     End Function
 
+    ''' <summary>
+    ''' A canvas holding the shape string, as the editor imports it.
+    ''' </summary>
+    Public Function Canvas(ByVal sagoma As String) As CadPanel
+        Dim cad As New CadPanel With {.Size = New Size(400, 300)}
+        Assert.True(cad.Import(sagoma, CadPanel.ImportExportTypes.Sag))
+        Return cad
+    End Function
+
+    ''' <summary>
+    ''' A left click at p (drawing units), as the canvas hands it to its command engine.
+    ''' </summary>
+    Public Sub Click(ByVal cad As CadPanel, ByVal p As PointF)
+        Dim chk = cad.Project.CmdEngine.GetChecker(cad.Painter.Zoom, False)
+        Dim r As New RectangleF(-1000, -1000, 2000, 2000)
+        cad.Project.CmdEngine.MouseMove(p, r, chk, MouseButtons.None, False, True, False)
+        cad.Project.CmdEngine.MouseDown(p, r, chk, MouseButtons.Left, False, True, False)
+        cad.Project.CmdEngine.MouseUp(p, r, chk, MouseButtons.Left, False, True)
+    End Sub
+
     Public Function Polylines(ByVal doc As dcDocument) As List(Of dcPolyline)
         Dim res As New List(Of dcPolyline)
         Dim en As New dcEnumerator(doc)

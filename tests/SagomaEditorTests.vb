@@ -63,7 +63,8 @@ Public Class SagomaEditorTests
 
     <Fact>
     Public Sub SplitCloneAndSignChangeTheDrawing()
-        SelectPart(ContainsResult.SelType.Line, 0, 1)
+        ' A side picked by its midpoint dot: a point selection with both ends set.
+        SelectPart(ContainsResult.SelType.Point, 0, 1)
         Press("btnSpezza")
         Assert.Equal(5, Poly.PointsCount)
 
@@ -78,6 +79,17 @@ Public Class SagomaEditorTests
         Assert.True(Poly.IsForo)
         mCad.Undo()
         Assert.False(Poly.IsForo)
+        mForm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AVertexOfAHoleBecomesAnArcAndTheShapeStaysAHole()
+        Poly.IsForo = True
+        SelectPart(ContainsResult.SelType.Point, 1, -1)
+        DirectCast(mEditor.Controls.Find("rbArco", True)(0), RadioButton).Checked = True
+        Assert.Equal(PointTypes.Arc, Poly.PointType(1))
+        Assert.True(Poly.IsForo)
+        Assert.True(DirectCast(mEditor.Controls.Find("rbNegativa", True)(0), RadioButton).Checked)
         mForm.Close()
     End Sub
 End Class

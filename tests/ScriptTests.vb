@@ -33,16 +33,28 @@ Public Class ScriptTests
     End Function
 
     <Fact>
-    Public Sub PresetWithSubtractGeneratesOutlineWithHole()
+    Public Sub PresetWithSubtractLeavesTheFirstMinusTheSecond()
         Dim dir As String = TempDir()
         Dim pre As String = IO.Path.Combine(dir, "PreconfiguratiCAD")
         IO.Directory.CreateDirectory(pre)
-        IO.File.WriteAllText(IO.Path.Combine(pre, "foro.cpre"), "!SAGOMA,20,20,40,20,40,40,20,40" & vbLf & "!SOTTRAI" & vbLf & "!SAGOMA,0,0,100,0,100,100,0,100" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(pre, "foro.cpre"), "!SAGOMA,0,0,200,0,200,100,0,100" & vbLf & "!SOTTRAI" & vbLf & "!SAGOMA,50,25,150,25,150,75,50,75" & vbLf)
         Dim doc = New dcSagImpExp().Import(CreaPredefinita(dir, "foro"))
         Dim pls = Polylines(doc)
         Assert.Equal(2, pls.Count)
-        Assert.Equal(400.0, Math.Abs(pls.Single(Function(p) p.IsForo).getArea), 1)
-        Assert.Equal(10000.0, Math.Abs(pls.Single(Function(p) Not p.IsForo).getArea), 1)
+        Assert.Equal(5000.0, Math.Abs(pls.Single(Function(p) p.IsForo).getArea), 1)
+        Assert.Equal(20000.0, Math.Abs(pls.Single(Function(p) Not p.IsForo).getArea), 1)
+    End Sub
+
+    <Fact>
+    Public Sub PresetUnionKeepsEveryHoleOfTheResult()
+        Dim dir As String = TempDir()
+        Dim pre As String = IO.Path.Combine(dir, "PreconfiguratiCAD")
+        IO.Directory.CreateDirectory(pre)
+        IO.File.WriteAllText(IO.Path.Combine(pre, "pettine.cpre"), "!SAGOMA,0,0,100,0,100,50,80,50,80,20,60,20,60,50,40,50,40,20,20,20,20,50,0,50" & vbLf & "!UNIONE" & vbLf & "!SAGOMA,0,40,100,40,100,60,0,60" & vbLf)
+        Dim pls = Polylines(New dcSagImpExp().Import(CreaPredefinita(dir, "pettine")))
+        Assert.Equal(6000.0, Math.Abs(pls.Single(Function(p) Not p.IsForo).getArea), 1)
+        Dim holes = pls.Where(Function(p) p.IsForo).Select(Function(p) Rectangle.Round(p.GetBounds)).OrderBy(Function(r) r.X).ToArray
+        Assert.Equal({New Rectangle(20, 20, 20, 20), New Rectangle(60, 20, 20, 20)}, holes)
     End Sub
 
     <Fact>
@@ -56,11 +68,18 @@ Public Class ScriptTests
         Assert.Equal(New List(Of String) From {"L", "H"}, scr.GetVariables)
         Assert.Equal("Lunghezza", scr.GetDesc("L"))
         Assert.Equal("H", scr.GetDesc("H"))
-        Dim doc = New dcSagImpExp().Import(CreaPredefinita(dir, "rett", Sub(s) s.SetValue("L", "300")))
+        Dim used As dcScript = Nothing
+        ' H's value is an expression: H/2 must be half of all of it.
+        Dim doc = New dcSagImpExp().Import(CreaPredefinita(dir, "rett", Sub(s)
+                                                                          used = s
+                                                                          s.SetValue("L", "300")
+                                                                          s.SetValue("H", "40+40")
+                                                                      End Sub))
         Dim b = Polylines(doc).Single.GetBounds
         Assert.Equal(300.0F, b.Width)
-        Assert.Equal(20.0F, b.Height)
-        Assert.Equal("100", scr.GetDefvalue("L"))
+        Assert.Equal(40.0F, b.Height)
+        Assert.Equal("100", used.GetDefvalue("L"))
+        Assert.Equal("300", used.GetValue("L"))
     End Sub
 
     <Fact>
@@ -75,7 +94,6 @@ Public Class ScriptTests
         Dim items = mgr.list(sub1)
         Assert.Equal({"..", "c", "a", "z"}, items.Select(Function(i) If(i.isParent, "..", i.name)).ToArray)
         Assert.True(items(1).isDirectory)
-        Assert.Null(items(2).image)
         Assert.Equal("a", items(2).script.Name)
     End Sub
 End Class

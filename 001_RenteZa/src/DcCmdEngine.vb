@@ -1,4 +1,4 @@
-Imports System.Drawing.Drawing2D
+﻿Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 Imports System
 
@@ -2140,7 +2140,7 @@ End Function
 
     ''' <summary>
     ''' Returns the result polygons, each oriented so that isOrario holds, with holes marked from
-    ''' the fori indices. Pieces with two points or fewer are dropped. Returns Nothing if an
+    ''' fori, GeometryApi's PosNeg list (1 for a hole, index-aligned with the results). Pieces with two points or fewer are dropped. Returns Nothing if an
     ''' exception occurs, and also for a command other than Union or Subtract, since plgs then stays
     ''' Nothing.
     ''' </summary>
@@ -2182,7 +2182,7 @@ End Function
                     Dim pl As New dcPolyline(plg, pl1.Layer)
                     pl.CheckOrentationDblPoints()
                     If pl.PointsCount > 2 Then
-                        If (fori.Contains(i)) then
+                        If fori(i) > 0 Then
                             pl.IsForo = true
                         End If
                         If (containarc) then 

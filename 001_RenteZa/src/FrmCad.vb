@@ -766,7 +766,7 @@ Public Class FrmCad
                                     If lpol.Count > 1 Then
                                         Dim sag1 As dcPolyline = lpol(lpol.Count - 2)
                                         Dim sag2 As dcPolyline = lpol(lpol.Count - 1)
-                                        Dim nsag As List(Of dcPolyline) = DcCmdEngine.booleane(sag1, sag2, pendingCmd)
+                                        Dim nsag As List(Of dcPolyline) = DcCmdEngine.booleane(sag2, sag1, pendingCmd)
                                         ' If the boolean returns nothing, both operands stay in
                                         ' the list unchanged.
                                         If nsag IsNot Nothing AndAlso nsag.Count > 0 Then

@@ -1004,7 +1004,7 @@ Public Class FrmCad2
 
                                     poly = resList(resList.Count - 1)
 
-                                    booleanList = DcCmdEngine.booleane(poly1, poly, nextLogic)
+                                    booleanList = DcCmdEngine.booleane(poly, poly1, nextLogic)
                                     If Not booleanList Is Nothing AndAlso booleanList.Count > 0 Then
                                         ' The two operands are removed only when the boolean
                                         ' returns at least one polyline. Otherwise both stay in

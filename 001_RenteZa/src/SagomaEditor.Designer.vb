@@ -56,7 +56,9 @@ Partial Class SagomaEditor
         Me.btnPrimoPunto = New TorvoVex.ZalsalinButton
         Me.rbPositiva = New System.Windows.Forms.RadioButton
         Me.rbNegativa = New System.Windows.Forms.RadioButton
+        Me.pnlSegno = New System.Windows.Forms.Panel
         Me.chkRaccPrec = New System.Windows.Forms.CheckBox
+        Me.pnlSegno.SuspendLayout()
         Me.SuspendLayout()
         '
         'Label1
@@ -369,20 +371,30 @@ Partial Class SagomaEditor
         '
         'rbPositiva
         '
-        Me.rbPositiva.Location = New System.Drawing.Point(3, 548)
+        Me.rbPositiva.Location = New System.Drawing.Point(3, 0)
         Me.rbPositiva.Name = "rbPositiva"
         Me.rbPositiva.Size = New System.Drawing.Size(90, 20)
-        Me.rbPositiva.TabIndex = 32
+        Me.rbPositiva.TabIndex = 0
         Me.rbPositiva.Text = "Positiva"
         '
         'rbNegativa
         '
-        Me.rbNegativa.Location = New System.Drawing.Point(98, 548)
+        Me.rbNegativa.Location = New System.Drawing.Point(98, 0)
         Me.rbNegativa.Name = "rbNegativa"
         Me.rbNegativa.Size = New System.Drawing.Size(90, 20)
         Me.rbNegativa.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.rbNegativa.TabIndex = 33
+        Me.rbNegativa.TabIndex = 1
         Me.rbNegativa.Text = "Negativa"
+        '
+        'pnlSegno
+        '
+        Me.pnlSegno.Controls.Add(Me.rbPositiva)
+        Me.pnlSegno.Controls.Add(Me.rbNegativa)
+        Me.pnlSegno.Location = New System.Drawing.Point(0, 548)
+        Me.pnlSegno.Name = "pnlSegno"
+        Me.pnlSegno.Size = New System.Drawing.Size(194, 20)
+        Me.pnlSegno.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.pnlSegno.TabIndex = 32
         '
         'SagomaEditor
         '
@@ -422,12 +434,12 @@ Partial Class SagomaEditor
         Me.Controls.Add(Me.btnVerticale)
         Me.Controls.Add(Me.btnCentro)
         Me.Controls.Add(Me.btnPrimoPunto)
-        Me.Controls.Add(Me.rbPositiva)
-        Me.Controls.Add(Me.rbNegativa)
+        Me.Controls.Add(Me.pnlSegno)
         Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ForeColor = System.Drawing.Color.Navy
         Me.Name = "SagomaEditor"
         Me.Size = New System.Drawing.Size(194, 572)
+        Me.pnlSegno.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
@@ -466,5 +478,6 @@ Partial Class SagomaEditor
     Friend WithEvents btnPrimoPunto As TorvoVex.ZalsalinButton
     Friend WithEvents rbPositiva As System.Windows.Forms.RadioButton
     Friend WithEvents rbNegativa As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlSegno As System.Windows.Forms.Panel
 
 End Class

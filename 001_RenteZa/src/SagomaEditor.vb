@@ -14,10 +14,8 @@ Public Class SagomaEditor
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        ' Add any initialization after the InitializeComponent() call.
-        For Each c As Control In New Control() {lblInfo, lblHints, btnElimina, lblTipo, rbSegmento, rbArco, lblBordo, btnSpezza, chkCurva, lblOffsetSpezza, btnRaccorda, chkRaccPrec, lblRaggio, btnDiagonale, lblDistanza, btnClona, lblOffset, btnSposta, lblDx, lblDy, lblSpecchia, btnOrizzontale, btnVerticale, btnCentro, btnPrimoPunto, rbPositiva, rbNegativa}
-            c.Text = dcGlob.trad(c.Text)
-        Next
+        ' Add any initialization after the InitializeComponent() call. The labels and buttons are
+        ' translated by the form's FormStyler; the hints are built here from two texts.
         lblHints.Text = dcGlob.trad("- mouse click + tasto ctrl per selezionare tutta la sagoma da un punto del poligono") & vbCrLf & dcGlob.trad("- mouse click + tasto alt per spostare o selezionare punto di riferimento sagoma")
         txRaggio.Text = dcGlob.mis2str(10)
         txDistanza.Text = dcGlob.mis2str(10)
@@ -110,7 +108,7 @@ Public Class SagomaEditor
     Private Sub btnSpezza_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSpezza.Click
         If Not canEdit() Then Return
         Dim s As SelectionContext = mPoly.Selected
-        If s.sType <> ContainsResult.SelType.Line Then Return
+        If s.Index1 < 0 OrElse s.Index2 < 0 Then Return
         If mCad.Project.CmdEngine.BreakPolygon(s.Index1, s.Index2, mPoly, chkCurva.Checked, dcGlob.str2mis(txOffsetSpezza.Text)) Then done()
     End Sub
 

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' A preset job (.cpre): "!" lines that GeneraDaScript reads. Variables are declared in the same
 ''' style, as "!VAR,name,default[,description]" lines, which GeneraDaScript ignores; Resolve puts
-''' their current values in place of each whole-word use in the other lines. The file is read
-''' again whenever it has changed on disk.
+''' their current values, each in parentheses so that it acts as one number, in place of each
+''' whole-word use in the other lines. The file is read again whenever it has changed on disk.
 ''' </summary>
 Public Class dcScript
     Private ReadOnly mFilename As String
@@ -107,7 +107,7 @@ Public Class dcScript
         End If
         For Each lin In Lines(mText)
             If rx IsNot Nothing AndAlso Not IsVarLine(lin.Trim.Split(","c)) Then
-                lin = rx.Replace(lin, Function(m) mValues(m.Value))
+                lin = rx.Replace(lin, Function(m) "(" & mValues(m.Value) & ")")
             End If
             res.Append(lin).Append(vbCrLf)
         Next
