@@ -16,19 +16,39 @@ Public Class TorvoVexTests
     End Sub
 
     <Fact>
-    Public Sub GridCellPropertiesRoundTripThroughCell()
-        Dim g As New ZalsalinDataGridView
-        g.Cols = 3
-        g.Rows = 3
-        g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpText, 1, 1) = "abc"
-        Assert.Equal("abc", g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpText, 1, 1))
-        g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpValue, 1, 2) = 12.5
-        Assert.Equal(12.5, g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpValue, 1, 2))
-        g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpChecked, 2, 1) = CheckState.Checked
-        Assert.Equal(CheckState.Checked, g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpChecked, 2, 1))
-        Dim payload As New Object
-        g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpData, 2, 2) = payload
-        Assert.Same(payload, g.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpData, 2, 2))
+    Public Sub RuleGridListAndButtonCellsEditTheirValues()
+        Dim f As New Form With {.Size = New Size(900, 400)}
+        Dim rg As New ZALSALINDefRegola With {.Dock = DockStyle.Fill}
+        f.Controls.Add(rg)
+        f.Show()
+        rg.Carica("T,Nome", Nothing)
+        Dim grid As ZalsalinDataGridView = rg.Controls.Find("vDef", True)(0)
+        Dim dg As DataGridView = grid.Controls.Find("dg", True)(0)
+        ' A click on the Tipo cell, as the grid handles it, opens its list.
+        Dim tipo = grid.GetCellAt(1, 2)
+        dg.CurrentCell = tipo
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dg, {New DataGridViewCellEventArgs(tipo.ColumnIndex, tipo.RowIndex)})
+        Dim combo = Assert.IsType(Of ComboBoxEditingControl)(dg.EditingControl)
+        combo.SelectedIndex = combo.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList.IndexOf("Misura")
+        dg.EndEdit()
+        Assert.Equal("M,Nome", rg.SalvaRegola(Nothing))
+
+        ' The Valori cell shows its button, which opens the value list editor.
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each ed In Application.OpenForms.OfType(Of FrmEditText).ToArray
+                                   ed.Controls.Find("txEditor", True)(0).Text = "a" & vbCrLf & "b"
+                                   ed.Close()
+                               Next
+                           End Sub
+        dg.CurrentCell = grid.GetCellAt(1, 8)
+        Dim btn = Assert.IsType(Of ButtonEditingControl)(dg.EditingControl)
+        t.Start()
+        DirectCast(btn.Controls.Find("btn", True)(0), Button).PerformClick()
+        t.Stop()
+        Assert.Equal("M,Nome,,,,,,a|b", rg.SalvaRegola(Nothing))
+        Assert.Equal("X", grid.CellText(1, 8))
+        f.Close()
     End Sub
 
     ''' <summary>Two text fields, edited through TextEditor rows.</summary>
@@ -54,18 +74,29 @@ Public Class TorvoVexTests
     End Class
 
     <Fact>
-    Public Sub ViewerShowsARowPerFieldAndWritesEditsBack()
+    Public Sub ViewerShowsARowPerFieldAndDownMovesOnAfterAnEdit()
         Dim obj As New Pair
-        Dim v As New BindableObjectViewer
+        Dim f As New Form
+        Dim v As New BindableObjectViewer With {.Dock = DockStyle.Fill}
+        f.Controls.Add(v)
+        f.Show()
         v.BindableObject = obj
         Dim rows = v.Controls.Find("pnlItems", True)(0).Controls.OfType(Of TextEditor).ToList
         Assert.Equal(2, rows.Count)
         Dim first = rows.Single(Function(r) CStr(r.BindableItem.GetValue()) = "uno")
         Dim changed As BindableItem = Nothing
         AddHandler v.ValueChanged, Sub(s, item) changed = item
-        first.BindableItem.SetValue("primo")
+        Dim box As TextBox = first.Controls.Find("txValue", True)(0)
+        box.Focus()
+        box.Text = "primo"
+        ' Down as the text box receives it from the display.
+        Dim down = Message.Create(box.Handle, &H100, New IntPtr(Keys.Down), IntPtr.Zero)
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {down})
+        Application.DoEvents()
         Assert.Equal("primo", obj.Values(0))
         Assert.Same(first.BindableItem, changed)
+        Assert.True(rows.Single(Function(r) r IsNot first).ContainsFocus)
+        f.Close()
     End Sub
 
     ''' <summary>Settings store of the test's own: a dictionary, translating to upper case.</summary>

@@ -110,8 +110,12 @@ ByVal wRemoveMsg As Int32) As Boolean
 
         Dim m As MSG = New MSG
         Dim hwnd As IntPtr = Me.Handle
-        Do While PeekMessage(m, New HandleRef(Me, hwnd), msgMin, msgMax, 1)
-        Loop
+        Try
+            Do While PeekMessage(m, New HandleRef(Me, hwnd), msgMin, msgMax, 1)
+            Loop
+        Catch ex As EntryPointNotFoundException
+            ' Mono has no user32 queue to drain; the key is still kept from the base handler.
+        End Try
     End Sub
 
     Private Sub TrappedKeyDown(ByVal e As KeyEventArgs)

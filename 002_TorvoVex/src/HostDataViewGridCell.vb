@@ -98,8 +98,15 @@ Public Class HostDataViewGridCell
     End Function
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As System.Int32, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As System.Windows.Forms.DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' Mono's text box cell puts its own TextBox in as the grid's editing control, so there the
+        ' base runs for text cells only; the other types keep the control made from EditType.
+        If Me.CellDataType = CellDataTypes.Text OrElse Type.GetType("Mono.Runtime") Is Nothing Then
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        End If
         Dim ctl As Windows.Forms.IDataGridViewEditingControl = CType(Me.DataGridView.EditingControl, Windows.Forms.IDataGridViewEditingControl)
+        ' Mono hands the grid to the control only after this call; the combo's selection change
+        ' needs it.
+        ctl.EditingControlDataGridView = Me.DataGridView
 
         ' The grid creates the editing control from EditType, which switches on the same
         ' CellDataType, so these casts match the control in place.

@@ -44,11 +44,12 @@ Public Class ZALSALINDefRegola
             .ColBackcolor(1) = SkinColor(&HB0FFFF)
             .ColBackcolor(4) = SkinColor(&HB0FFFF)
             .ColBackcolor(7) = SkinColor(&HB0FFFF)
-            .ColComboList(13) = "0|1|2|3"
-            .ColComboList(12) = "0|1|2|3|4|5|6|7|8|9"
+            ' A combo list holds key|text pairs; each choice here is its own key.
+            .ColComboList(13) = "0|0|1|1|2|2|3|3"
+            .ColComboList(12) = "0|0|1|1|2|2|3|3|4|4|5|5|6|6|7|7|8|8|9|9"
             ' "..." gives the value list column its edit button, handled in vDef_CellButtonClick.
             .ColComboList(8) = "..."
-            .ColComboList(2) = REGOLACOMBOCODICI
+            .ColComboList(2) = String.Join("|", Split(REGOLACOMBOCODICI, "|").Select(Function(n) n & "|" & n))
             ' Row 0 is the fixed header, so at most 199 rules fit.
             .Rows = MAXDEF
             For k = 1 To .Rows - 1
