@@ -51,6 +51,35 @@ Public Class TorvoVexTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub DateCellEditsThroughItsCalendarUnderTheRowHeaderTitles()
+        Dim f As New Form
+        Dim g As New ZalsalinDataGridView With {.Dock = DockStyle.Fill}
+        f.Controls.Add(g)
+        f.Show()
+        g.FormatString = "|Articolo|Consegna"
+        Assert.Equal("Articolo|Consegna", g.FormatString)
+        g.Rows = 2
+        Dim cell As HostDataViewGridCell = g.GetCellAt(1, 2)
+        cell.CellDataType = HostDataViewGridCell.CellDataTypes.Datetime
+        Dim dg As DataGridView = g.Controls.Find("dg", True)(0)
+        dg.CurrentCell = cell
+        Assert.True(dg.BeginEdit(False))
+        DirectCast(dg.EditingControl, DateTimePicker).Value = New Date(2026, 3, 4)
+        dg.EndEdit()
+        Assert.Equal(New Date(2026, 3, 4), cell.Value)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub IntellisenseEntryMovesTheTypedWordToTheTopOnce()
+        Dim box As New IntellisenseTextbox
+        box.Items.AddRange({"sedia", "tavolo"})
+        box.Text = "tavolo"
+        Assert.True(box.AddCurrent())
+        Assert.Equal({"tavolo", "sedia"}, box.Items.Cast(Of String).ToArray)
+    End Sub
+
     ''' <summary>Two text fields, edited through TextEditor rows.</summary>
     Private Class Pair
         Implements IBindableObject

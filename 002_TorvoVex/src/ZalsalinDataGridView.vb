@@ -307,7 +307,9 @@ Public Class ZalsalinDataGridView
                 Dim sa = value.Split("|"c)
 
                 If FixedCols Then
-                    Cols = sa.Length - 1
+                    ' The first segment titles the row-header column, which Cols counts too: "|A|B"
+                    ' gives two data columns.
+                    Cols = sa.Length
                     For i = 1 To sa.Length - 1
                         dg.Columns(i - 1).HeaderText = sa(i)
                     Next
