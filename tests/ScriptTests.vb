@@ -9,10 +9,14 @@ Public Class ScriptTests
     End Function
 
     ''' <summary>
-    ''' Opens FrmCad on an empty drawing with the given folder, selects the script and presses
-    ''' "Crea predefinita"; returns the shape handed back.
+    ''' Writes the preset job name.cpre into a new folder, opens FrmCad on an empty drawing with that
+    ''' folder, selects the script and presses "Crea predefinita"; returns the shape handed back.
     ''' </summary>
-    Private Shared Function CreaPredefinita(ByVal dir As String, ByVal name As String, Optional ByVal edit As Action(Of dcScript) = Nothing) As String
+    Private Shared Function CreaPredefinita(ByVal name As String, ByVal text As String, Optional ByVal edit As Action(Of dcScript) = Nothing) As String
+        Dim dir As String = TempDir()
+        Dim pre As String = IO.Path.Combine(dir, "PreconfiguratiCAD")
+        IO.Directory.CreateDirectory(pre)
+        IO.File.WriteAllText(IO.Path.Combine(pre, name & ".cpre"), text)
         Dim f As New FrmCad
         CloseWhenShown(f, Sub()
                               Dim lst = Find(Of ListView)(f, "lstViewPreconf")
@@ -34,12 +38,7 @@ Public Class ScriptTests
 
     <Fact>
     Public Sub PresetWithSubtractLeavesTheFirstMinusTheSecond()
-        Dim dir As String = TempDir()
-        Dim pre As String = IO.Path.Combine(dir, "PreconfiguratiCAD")
-        IO.Directory.CreateDirectory(pre)
-        IO.File.WriteAllText(IO.Path.Combine(pre, "foro.cpre"), "!SAGOMA,0,0,200,0,200,100,0,100" & vbLf & "!SOTTRAI" & vbLf & "!SAGOMA,50,25,150,25,150,75,50,75" & vbLf)
-        Dim doc = New dcSagImpExp().Import(CreaPredefinita(dir, "foro"))
-        Dim pls = Polylines(doc)
+        Dim pls = Polylines(New dcSagImpExp().Import(CreaPredefinita("foro", "!SAGOMA,0,0,200,0,200,100,0,100" & vbLf & "!SOTTRAI" & vbLf & "!SAGOMA,50,25,150,25,150,75,50,75" & vbLf)))
         Assert.Equal(2, pls.Count)
         Assert.Equal(5000.0, Math.Abs(pls.Single(Function(p) p.IsForo).getArea), 1)
         Assert.Equal(20000.0, Math.Abs(pls.Single(Function(p) Not p.IsForo).getArea), 1)
@@ -47,11 +46,7 @@ Public Class ScriptTests
 
     <Fact>
     Public Sub PresetUnionKeepsEveryHoleOfTheResult()
-        Dim dir As String = TempDir()
-        Dim pre As String = IO.Path.Combine(dir, "PreconfiguratiCAD")
-        IO.Directory.CreateDirectory(pre)
-        IO.File.WriteAllText(IO.Path.Combine(pre, "pettine.cpre"), "!SAGOMA,0,0,100,0,100,50,80,50,80,20,60,20,60,50,40,50,40,20,20,20,20,50,0,50" & vbLf & "!UNIONE" & vbLf & "!SAGOMA,0,40,100,40,100,60,0,60" & vbLf)
-        Dim pls = Polylines(New dcSagImpExp().Import(CreaPredefinita(dir, "pettine")))
+        Dim pls = Polylines(New dcSagImpExp().Import(CreaPredefinita("pettine", "!SAGOMA,0,0,100,0,100,50,80,50,80,20,60,20,60,50,40,50,40,20,20,20,20,50,0,50" & vbLf & "!UNIONE" & vbLf & "!SAGOMA,0,40,100,40,100,60,0,60" & vbLf)))
         Assert.Equal(6000.0, Math.Abs(pls.Single(Function(p) Not p.IsForo).getArea), 1)
         Dim holes = pls.Where(Function(p) p.IsForo).Select(Function(p) Rectangle.Round(p.GetBounds)).OrderBy(Function(r) r.X).ToArray
         Assert.Equal({New Rectangle(20, 20, 20, 20), New Rectangle(60, 20, 20, 20)}, holes)
@@ -59,25 +54,20 @@ Public Class ScriptTests
 
     <Fact>
     Public Sub VariablesAreListedAndChangeTheGeneratedSize()
-        Dim dir As String = TempDir()
-        Dim pre As String = IO.Path.Combine(dir, "PreconfiguratiCAD")
-        IO.Directory.CreateDirectory(pre)
-        Dim file As String = IO.Path.Combine(pre, "rett.cpre")
-        IO.File.WriteAllText(file, "!VAR,L,100,Lunghezza" & vbCrLf & "!VAR,H,40" & vbCrLf & "!SAGOMA,0,0,L,0,L,H/2,0,H/2" & vbCrLf)
-        Dim scr As New dcScript(file)
-        Assert.Equal(New List(Of String) From {"L", "H"}, scr.GetVariables)
-        Assert.Equal("Lunghezza", scr.GetDesc("L"))
-        Assert.Equal("H", scr.GetDesc("H"))
         Dim used As dcScript = Nothing
         ' H's value is an expression: H/2 must be half of all of it.
-        Dim doc = New dcSagImpExp().Import(CreaPredefinita(dir, "rett", Sub(s)
-                                                                          used = s
-                                                                          s.SetValue("L", "300")
-                                                                          s.SetValue("H", "40+40")
-                                                                      End Sub))
-        Dim b = Polylines(doc).Single.GetBounds
+        Dim sagoma As String = CreaPredefinita("rett", "!VAR,L,100,Lunghezza" & vbCrLf & "!VAR,H,40" & vbCrLf & "!SAGOMA,0,0,L,0,L,H/2,0,H/2" & vbCrLf,
+                                               Sub(s)
+                                                   used = s
+                                                   s.SetValue("L", "300")
+                                                   s.SetValue("H", "40+40")
+                                               End Sub)
+        Dim b = Polylines(New dcSagImpExp().Import(sagoma)).Single.GetBounds
         Assert.Equal(300.0F, b.Width)
         Assert.Equal(40.0F, b.Height)
+        Assert.Equal(New List(Of String) From {"L", "H"}, used.GetVariables)
+        Assert.Equal("Lunghezza", used.GetDesc("L"))
+        Assert.Equal("H", used.GetDesc("H"))
         Assert.Equal("100", used.GetDefvalue("L"))
         Assert.Equal("300", used.GetValue("L"))
     End Sub

@@ -22,13 +22,10 @@ Public Class dcCircle
         End Get
     End Property
 
-    Public Property Radius As Single
+    Public ReadOnly Property Radius As Single
         Get
             Return mShape.Radius
         End Get
-        Set(ByVal value As Single)
-            mShape.Radius = value
-        End Set
     End Property
 
     Public Overrides Function ToString() As String

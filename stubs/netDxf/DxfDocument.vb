@@ -16,7 +16,6 @@ Public Class DxfDocument
     Public ReadOnly Property Arcs As New List(Of Arc)
     Public ReadOnly Property Circles As New List(Of Circle)
 
-    Private ReadOnly mEntities As New List(Of IEntityObject)
     Private Shared ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
 
     Public Sub AddEntity(ByVal entity As IEntityObject)
@@ -29,8 +28,9 @@ Public Class DxfDocument
 #Region " Save "
 
     ''' <summary>
-    ''' Writes HEADER, TABLES (line type and layers) and ENTITIES. R12 has no LWPOLYLINE, so a
-    ''' lightweight polyline is written as POLYLINE, VERTEX (with its bulge) and SEQEND.
+    ''' Writes HEADER, TABLES (line type and layers) and ENTITIES. The entities are the lightweight
+    ''' polylines RenteZa adds; R12 has no LWPOLYLINE, so each is written as POLYLINE, VERTEX (with
+    ''' its bulge) and SEQEND.
     ''' </summary>
     Public Function Save(ByVal file As String, ByVal version As DxfVersion) As Boolean
         Using w As New StreamWriter(file, False, New Text.UTF8Encoding(False))
@@ -49,8 +49,8 @@ Public Class DxfDocument
             Pair(w, 0, "ENDTAB")
             Pair(w, 0, "ENDSEC")
             Pair(w, 0, "SECTION") : Pair(w, 2, "ENTITIES")
-            For Each e In mEntities
-                WriteEntity(w, e)
+            For Each lw In LightWeightPolyline
+                WritePolyline(w, lw)
             Next
             Pair(w, 0, "ENDSEC")
             Pair(w, 0, "EOF")
@@ -58,43 +58,16 @@ Public Class DxfDocument
         Return True
     End Function
 
-    Private Shared Sub WriteEntity(ByVal w As TextWriter, ByVal e As EntityObject)
-        If TypeOf e Is Line Then
-            Dim l As Line = e
-            Pair(w, 0, "LINE") : Pair(w, 8, e.Layer.Name)
-            Point(w, 10, l.StartPoint) : Point(w, 11, l.EndPoint)
-        ElseIf TypeOf e Is Circle Then
-            Dim c As Circle = e
-            Pair(w, 0, If(TypeOf e Is Arc, "ARC", "CIRCLE")) : Pair(w, 8, e.Layer.Name)
-            Point(w, 10, c.Center) : Pair(w, 40, c.Radius)
-            If TypeOf e Is Arc Then Pair(w, 50, DirectCast(e, Arc).StartAngle) : Pair(w, 51, DirectCast(e, Arc).EndAngle)
-        ElseIf TypeOf e Is LwPolyline Then
-            Dim lw As LwPolyline = e
-            Pair(w, 0, "POLYLINE") : Pair(w, 8, e.Layer.Name) : Pair(w, 66, 1)
-            Point(w, 10, New Vector3(0, 0, lw.Elevation)) : Pair(w, 70, If(lw.IsClosed, 1, 0))
-            Normal(w, e)
-            For Each v In lw.Vertexes
-                Pair(w, 0, "VERTEX") : Pair(w, 8, e.Layer.Name)
-                Point(w, 10, New Vector3(v.Location.X, v.Location.Y, lw.Elevation))
-                If v.Bulge <> 0 Then Pair(w, 42, v.Bulge)
-            Next
-            Pair(w, 0, "SEQEND") : Pair(w, 8, e.Layer.Name)
-            Return
-        ElseIf TypeOf e Is Polyline Then
-            Dim pl As Polyline = e
-            Pair(w, 0, "POLYLINE") : Pair(w, 8, e.Layer.Name) : Pair(w, 66, 1)
-            Point(w, 10, New Vector3(0, 0, 0)) : Pair(w, 70, If(pl.IsClosed, 9, 8))
-            For Each v In pl.Vertexes
-                Pair(w, 0, "VERTEX") : Pair(w, 8, e.Layer.Name) : Point(w, 10, v.Location) : Pair(w, 70, 32)
-            Next
-            Pair(w, 0, "SEQEND") : Pair(w, 8, e.Layer.Name)
-            Return
-        End If
-        Normal(w, e)
-    End Sub
-
-    Private Shared Sub Normal(ByVal w As TextWriter, ByVal e As EntityObject)
-        If e.Normal.X <> 0 OrElse e.Normal.Y <> 0 OrElse e.Normal.Z <> 1 Then Point(w, 210, e.Normal)
+    Private Shared Sub WritePolyline(ByVal w As TextWriter, ByVal lw As LwPolyline)
+        Pair(w, 0, "POLYLINE") : Pair(w, 8, lw.Layer.Name) : Pair(w, 66, 1)
+        Point(w, 10, New Vector3(0, 0, lw.Elevation)) : Pair(w, 70, If(lw.IsClosed, 1, 0))
+        If lw.Normal.X <> 0 OrElse lw.Normal.Y <> 0 OrElse lw.Normal.Z <> 1 Then Point(w, 210, lw.Normal)
+        For Each v In lw.Vertexes
+            Pair(w, 0, "VERTEX") : Pair(w, 8, lw.Layer.Name)
+            Point(w, 10, New Vector3(v.Location.X, v.Location.Y, lw.Elevation))
+            If v.Bulge <> 0 Then Pair(w, 42, v.Bulge)
+        Next
+        Pair(w, 0, "SEQEND") : Pair(w, 8, lw.Layer.Name)
     End Sub
 
     Private Shared Sub Point(ByVal w As TextWriter, ByVal code As Integer, ByVal p As Vector3)
@@ -147,7 +120,7 @@ Public Class DxfDocument
     ''' </summary>
     Public Sub Load(ByVal file As String)
         Layers.Clear() : Blocks.Clear() : Lines.Clear() : LightWeightPolyline.Clear()
-        Polylines.Clear() : Arcs.Clear() : Circles.Clear() : mEntities.Clear()
+        Polylines.Clear() : Arcs.Clear() : Circles.Clear()
         Dim text = IO.File.ReadAllLines(file)
         Dim recs As New List(Of Record)
         For i = 0 To text.Length - 2 Step 2
@@ -181,7 +154,7 @@ Public Class DxfDocument
                 Case "LAYER"
                     If section = "TABLES" Then Layers.Add(New Layer(r.Str(2, "0")))
                 Case "BLOCK"
-                    blk = New Block With {.Name = r.Str(2, String.Empty), .BasePoint = r.Vec(10, New Vector3)}
+                    blk = New Block With {.BasePoint = r.Vec(10, New Vector3)}
                     Blocks.Add(blk)
                 Case "ENDBLK"
                     blk = Nothing
@@ -200,7 +173,6 @@ Public Class DxfDocument
             blk.Entities.Add(e)
             Return
         End If
-        mEntities.Add(e)
         If TypeOf e Is Line Then
             Lines.Add(e)
         ElseIf TypeOf e Is Arc Then

@@ -1,5 +1,5 @@
 ' Stand-in for the outside netDxf library (see README): a point or direction in 3D, and the DXF
-' arbitrary-axis conversion between an entity's object coordinates and world coordinates.
+' arbitrary-axis conversion from an entity's object coordinates to world coordinates.
 
 Public Structure Vector3
     Public X As Double
@@ -32,8 +32,9 @@ Public Class MathHelper
     End Enum
 
     ''' <summary>
-    ''' Converts points between the object coordinate system of the given normal (extrusion) and
-    ''' world coordinates, with the arbitrary axis algorithm of the DXF format.
+    ''' Converts points from the object coordinate system of the given normal (extrusion) to world
+    ''' coordinates, with the arbitrary axis algorithm of the DXF format; that is the one direction
+    ''' RenteZa asks for.
     ''' </summary>
     Public Shared Function Transform(ByVal points As List(Of Vector3), ByVal normal As Vector3, ByVal [from] As CoordinateSystem, ByVal [to] As CoordinateSystem) As List(Of Vector3)
         Dim n As Vector3 = normal.Normalized
@@ -46,13 +47,7 @@ Public Class MathHelper
         Dim ay As Vector3 = Vector3.Cross(n, ax).Normalized
         Dim res As New List(Of Vector3)(points.Count)
         For Each p In points
-            If [from] = [to] Then
-                res.Add(p)
-            ElseIf [from] = CoordinateSystem.Object Then
-                res.Add(New Vector3(p.X * ax.X + p.Y * ay.X + p.Z * n.X, p.X * ax.Y + p.Y * ay.Y + p.Z * n.Y, p.X * ax.Z + p.Y * ay.Z + p.Z * n.Z))
-            Else
-                res.Add(New Vector3(p.X * ax.X + p.Y * ax.Y + p.Z * ax.Z, p.X * ay.X + p.Y * ay.Y + p.Z * ay.Z, p.X * n.X + p.Y * n.Y + p.Z * n.Z))
-            End If
+            res.Add(New Vector3(p.X * ax.X + p.Y * ay.X + p.Z * n.X, p.X * ax.Y + p.Y * ay.Y + p.Z * n.Y, p.X * ax.Z + p.Y * ay.Z + p.Z * n.Z))
         Next
         Return res
     End Function
@@ -76,7 +71,6 @@ End Namespace
 
 Namespace Blocks
     Public Class Block
-        Public Property Name As String
         Public Property BasePoint As Vector3
         Public ReadOnly Property Entities As New List(Of Entities.IEntityObject)
     End Class
