@@ -143,6 +143,28 @@ Public Class DocumentTests
         Assert.Contains(Enumerable.Range(0, pl.PointsCount), Function(i) pl.Point(i) = New PointF(100, 0))
     End Sub
 
+    ''' <summary>
+    ''' A direct print goes to the default printer: on this host the PDF printer that .ci/run sets
+    ''' up, which writes into the folder named by Out in cups-pdf.conf.
+    ''' </summary>
+    <Fact>
+    Public Sub DirectPrintProducesAPdfOfTheDrawing()
+        Dim outLine = IO.File.ReadAllLines("/etc/cups/cups-pdf.conf").Single(Function(l) l.StartsWith("Out "))
+        Dim dir As String = outLine.Substring(4).Trim.Replace("${HOME}", Environment.GetEnvironmentVariable("HOME"))
+        Dim before As String() = If(IO.Directory.Exists(dir), IO.Directory.GetFiles(dir, "*.pdf"), {})
+        Dim cad = Canvas("0,0,100,0,100,50,0,50")
+        Assert.True(cad.Print(False, True))
+        Dim pdf As String = Nothing
+        Dim until As Date = Date.Now.AddSeconds(20)
+        Do While pdf Is Nothing AndAlso Date.Now < until
+            Threading.Thread.Sleep(250)
+            If IO.Directory.Exists(dir) Then pdf = IO.Directory.GetFiles(dir, "*.pdf").Except(before).FirstOrDefault(Function(f) New IO.FileInfo(f).Length > 0)
+        Loop
+        Assert.NotNull(pdf)
+        Threading.Thread.Sleep(500)
+        Assert.StartsWith("%PDF", IO.File.ReadAllText(pdf).Substring(0, 4))
+    End Sub
+
     <Fact>
     Public Sub BooleansMergeAndCutShapes()
         Dim cad = Canvas("0,0,100,0,100,100,0,100")
