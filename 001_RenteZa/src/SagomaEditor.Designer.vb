@@ -124,7 +124,6 @@ Partial Class SagomaEditor
         Me.rbArco.Location = New System.Drawing.Point(143, 130)
         Me.rbArco.Name = "rbArco"
         Me.rbArco.Size = New System.Drawing.Size(50, 20)
-        Me.rbArco.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.rbArco.TabIndex = 6
         Me.rbArco.Text = "Arco"
         '
@@ -382,7 +381,6 @@ Partial Class SagomaEditor
         Me.rbNegativa.Location = New System.Drawing.Point(98, 0)
         Me.rbNegativa.Name = "rbNegativa"
         Me.rbNegativa.Size = New System.Drawing.Size(90, 20)
-        Me.rbNegativa.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.rbNegativa.TabIndex = 1
         Me.rbNegativa.Text = "Negativa"
         '
