@@ -1,4 +1,4 @@
-﻿Imports System.Drawing.Drawing2D
+Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 Imports System
 
@@ -2140,9 +2140,9 @@ End Function
 
     ''' <summary>
     ''' Returns the result polygons, each oriented so that isOrario holds, with holes marked from
-    ''' fori, GeometryApi's PosNeg list (1 for a hole, index-aligned with the results). Pieces with two points or fewer are dropped. Returns Nothing if an
-    ''' exception occurs, and also for a command other than Union or Subtract, since plgs then stays
-    ''' Nothing.
+    ''' fori, GeometryApi's PosNeg list (1 for a hole, index-aligned with the results). Pieces with
+    ''' two points or fewer are dropped. Returns Nothing if an exception occurs, and also for a
+    ''' command other than Union or Subtract, since plgs then stays Nothing.
     ''' </summary>
     Public Shared Function booleane(ByVal pl1 As dcPolyline, ByVal pl2 As dcPolyline, ByVal cmd As WaitingCommands) As List(Of dcPolyline)
         Try
