@@ -33,8 +33,10 @@ Public Class Crea2Tests
     Public Sub ShowOpensTheEditorAndHandsTheShapeBack()
         Dim dir As String = TempDir()
         Dim t As New Timer With {.Interval = 200}
+        Dim shown As FrmCad2 = Nothing
         AddHandler t.Tick, Sub()
                                For Each f In Application.OpenForms.OfType(Of FrmCad2).ToArray
+                                   shown = f
                                    f.Close()
                                Next
                            End Sub
@@ -46,6 +48,8 @@ Public Class Crea2Tests
         Assert.Equal(New SizeF(80, 40), Polylines(New dcSagImpExp().Import(sagoma)).Single.GetBounds.Size)
         Assert.Equal(",,,", info)
         Assert.True(IO.File.Exists(IO.Path.Combine(dir, "S2.jcad")))
+        ' Disposed by show, not left to a finalizer that would lay out its toolbar again.
+        Assert.True(shown.IsDisposed)
     End Sub
 
     <Fact>

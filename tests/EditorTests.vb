@@ -16,6 +16,20 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub ACornerNextToAShortSideFollowsADrag()
+        Dim cad = Canvas("0,0,100,0,100,5,0,5")
+        Dim eng = cad.Project.CmdEngine
+        Dim chk = eng.GetChecker(cad.Painter.Zoom, False)
+        Dim r As New RectangleF(-1000, -1000, 2000, 2000)
+        eng.MouseMove(New PointF(100, 0), r, chk, MouseButtons.None, False, True, False)
+        eng.MouseDown(New PointF(100, 0), r, chk, MouseButtons.Left, False, True, False)
+        eng.MouseMove(New PointF(110, 10), r, chk, MouseButtons.Left, False, True, False)
+        eng.MouseUp(New PointF(110, 10), r, chk, MouseButtons.Left, False, True)
+        Dim pl = Polylines(cad.Project).Single
+        Assert.Contains(New PointF(110, 10), Enumerable.Range(0, pl.PointsCount).Select(Function(i) pl.Point(i)))
+    End Sub
+
+    <Fact>
     Public Sub ScaleXRescalesTheImageToTheTypedMeasure()
         Dim cad = Canvas("0,0,100,0,100,50,0,50")
         Dim file As String = IO.Path.Combine(TempDir(), "img.png")

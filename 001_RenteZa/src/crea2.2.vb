@@ -84,8 +84,9 @@ Public Partial Class Crea2
     ''' </summary>
     Public Function eseguiSagoma(ByVal percorso As String, ByVal sagoma As String, ByVal nome As String) As String
         Try
-            Dim frm As New FrmCad2()
-            frm.ShowDialog(nome, sagoma, String.Empty, percorso, percorso, String.Empty, 0, True)
+            Using frm As New FrmCad2()
+                frm.ShowDialog(nome, sagoma, String.Empty, percorso, percorso, String.Empty, 0, True)
+            End Using
         Catch e As Exception
             MsgBox(e.Message)
         End Try
@@ -99,8 +100,9 @@ Public Partial Class Crea2
     ''' </summary>
     Public Function show(ByRef cod As String, ByRef sagoma As String, ByRef infoSag As String, percorsoCad As String, percorsoBordi As String, bordi As String, flag As Integer, params As String) As String
         Try
-            Dim frm As New FrmCad2()
-            frm.ShowDialog(cod, sagoma, infoSag, percorsoCad, percorsoBordi, bordi, flag, True)
+            Using frm As New FrmCad2()
+                frm.ShowDialog(cod, sagoma, infoSag, percorsoCad, percorsoBordi, bordi, flag, True)
+            End Using
 
         Catch e As Exception
             MsgBox(e.Message)
@@ -134,14 +136,15 @@ Public Partial Class Crea2
 
     Public Function Attiva(ByVal s As String, ByVal Valori As String, ByVal DES As String, ByVal PX As Integer, ByVal PY As Integer, ByVal PARAM As String) As String
         Try
-            Dim dlg As New FrmCad2()
+            Using dlg As New FrmCad2()
 
-            ' Without a host environment the dialog opens on the fixed E:\bin folders.
-            If sAmbiente IsNot Nothing Then
-                dlg.ShowDialog("SAG", s, String.Empty, sAmbiente.xPercorso, sAmbiente.xPercorso, String.Empty, 0, True)
-            Else
-                dlg.ShowDialog("SAG", s, String.Empty, "E:\bin", "E:\bin\bordi", String.Empty, 0, True)
-            End If
+                ' Without a host environment the dialog opens on the fixed E:\bin folders.
+                If sAmbiente IsNot Nothing Then
+                    dlg.ShowDialog("SAG", s, String.Empty, sAmbiente.xPercorso, sAmbiente.xPercorso, String.Empty, 0, True)
+                Else
+                    dlg.ShowDialog("SAG", s, String.Empty, "E:\bin", "E:\bin\bordi", String.Empty, 0, True)
+                End If
+            End Using
             Return s
         Catch ex As Exception
             MessageBox.Show(ex.Message & " " & ex.StackTrace)
@@ -157,8 +160,9 @@ Public Partial Class Crea2
         Catch ex As Exception
         End Try
 
-        Dim dlg As New FrmCad2()
-        dlg.ShowDialog("SAG", param, String.Empty, Ambiente.xPercorso, Ambiente.xPercorso, String.Empty, 0, True)
+        Using dlg As New FrmCad2()
+            dlg.ShowDialog("SAG", param, String.Empty, Ambiente.xPercorso, Ambiente.xPercorso, String.Empty, 0, True)
+        End Using
     End Sub
 
     ''' <summary>

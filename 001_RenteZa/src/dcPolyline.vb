@@ -1641,6 +1641,7 @@ Public Class dcPolyline
                 ElseIf res.Distance > pow Then
                     res.Distance = pow
                     res.Index1 = i
+                    res.Index2 = -1
                     res.sType = ContainsResult.SelType.Point
                 End If
             End If
