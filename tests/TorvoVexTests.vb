@@ -37,7 +37,8 @@ Public Class TorvoVexTests
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each ed In Application.OpenForms.OfType(Of FrmEditText).ToArray
-                                   ed.Controls.Find("txEditor", True)(0).Text = "a" & vbCrLf & "b"
+                                   ' Mono's text box puts only LF for a typed Enter.
+                                   ed.Controls.Find("txEditor", True)(0).Text = "a" & vbLf & "b"
                                    ed.Close()
                                Next
                            End Sub
@@ -68,6 +69,20 @@ Public Class TorvoVexTests
         DirectCast(dg.EditingControl, DateTimePicker).Value = New Date(2026, 3, 4)
         dg.EndEdit()
         Assert.Equal(New Date(2026, 3, 4), cell.Value)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TrackBarMovesOneStepPerArrowKey()
+        Dim f As New Form
+        Dim bar As New ZALSALINTrackBar With {.Value = 30}
+        f.Controls.Add(bar)
+        f.Show()
+        ' Right as the message loop hands it on: offered to the control first, then dispatched.
+        Dim right = Message.Create(bar.Handle, &H100, New IntPtr(Keys.Right), IntPtr.Zero)
+        bar.PreProcessControlMessage(right)
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {right})
+        Assert.Equal(31, bar.Value)
         f.Close()
     End Sub
 

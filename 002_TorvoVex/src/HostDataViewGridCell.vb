@@ -38,6 +38,8 @@ Public Class HostDataViewGridCell
     Private mRenderingState As CheckState = Windows.Forms.CheckState.Unchecked
     Private mRenderingText As String = String.Empty
     Private mRenderingSelected As Boolean = False
+    ' Set while a check box is drawn for a cell cache (see Paint).
+    Private Shared mDrawingCheckBox As Boolean = False
 
     ''' <summary>
     ''' The cell's own list wins; when it is empty the owning HostDataViewGridColumn's list is used.
@@ -227,7 +229,7 @@ Public Class HostDataViewGridCell
 
                 ' The content is skipped while the grid's editing control sits over this cell.
                 If Not cellEdited Then
-                    If PartPainted(paintParts, System.Windows.Forms.DataGridViewPaintParts.ContentForeground) Then
+                    If PartPainted(paintParts, System.Windows.Forms.DataGridViewPaintParts.ContentForeground) AndAlso Not mDrawingCheckBox Then
                         Dim borders As Rectangle = Me.BorderWidths(advancedBorderStyle)
                         ' The content area is the cell minus borders and padding. In right-to-left
                         ' layout the right padding is the leading offset.
@@ -298,7 +300,13 @@ Public Class HostDataViewGridCell
                                     ctl.ResumeLayout()
                                 Catch ex As Exception
                                 End Try
+                                ' The transparent back colour makes DrawToBitmap paint the grid
+                                ' behind the control, and with it the other cells. They skip their
+                                ' content meanwhile, so they cannot set the shared control to their
+                                ' own state before this cell's check is drawn.
+                                mDrawingCheckBox = True
                                 ctl.DrawToBitmap(mRenderingBitmap, newBounds)
+                                mDrawingCheckBox = False
                             End If
                         End If
                         '----
@@ -433,6 +441,11 @@ Public Class HostDataViewGridCell
                                 Catch ex As Exception
                                 End Try
                                 ctl.DrawToBitmap(mRenderingBitmap, newBounds)
+                                ' Mono's DrawToBitmap leaves out child controls, so the label and
+                                ' the button are drawn into their own places as well.
+                                For Each c As Control In ctl.Controls
+                                    c.DrawToBitmap(mRenderingBitmap, c.Bounds)
+                                Next
                             End If
                         End If
                         '----

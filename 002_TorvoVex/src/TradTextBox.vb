@@ -264,7 +264,7 @@ Public Class TradTextBox
 
     Private Sub setPosTextbox()
 
-        ' Each property is assigned only when it differs, so a call from OnResize that changes
+        ' Each property is assigned only when it differs, so a call from OnLayout that changes
         ' nothing assigns nothing.
         If txValue.Multiline Then
 
@@ -420,6 +420,9 @@ Public Class TradTextBox
 
         Dim newForm As New FrmTrads
         newForm.StartPosition = FormStartPosition.Manual
+        ' ShowDialog gives the dialog this font, which scales it: taken here first, the position
+        ' below is worked out on the dialog's final size.
+        newForm.Font = Me.Font
 
         ' Without a parent form, the dialog opens at its default Location, since StartPosition is
         ' Manual.
@@ -506,8 +509,8 @@ Public Class TradTextBox
         End If
     End Sub
 
-    Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
-        MyBase.OnResize(e)
+    Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+        MyBase.OnLayout(e)
         setPosTextbox()
     End Sub
 

@@ -410,7 +410,7 @@ removeP:
             s = s.Replace("|", vbCrLf)
             s = Replace(s, ";", ",")
             s = EditDataText(s, "Var.Loc.:" & vDef.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpText, Row, 1))
-            s = s.Replace(vbLf, "").Replace(vbCr, "|")
+            s = s.Replace(vbCrLf, "|").Replace(vbLf, "|").Replace(vbCr, "|")
             s = s.Replace(",", ";")
             vDef.Cell(ZalsalinDataGridView.CellPropertySettings.flexcpData, Row, Col) = s
             ' Column text only shows "X" when a list exists; the list itself lives in the cell

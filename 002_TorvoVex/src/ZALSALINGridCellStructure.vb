@@ -51,8 +51,9 @@ Friend Class CalendarEditingControl
    Public Sub ApplyCellStyleToEditingControl(ByVal dataGridViewCellStyle As System.Windows.Forms.DataGridViewCellStyle) Implements System.Windows.Forms.IDataGridViewEditingControl.ApplyCellStyleToEditingControl
       Me.Font = dataGridViewCellStyle.Font
 
-      ' Selection colors, as in the other editing controls of this grid.
-      Me.ForeColor = dataGridViewCellStyle.SelectionForeColor
+      ' Selection back colour, as in the other editing controls of this grid. A DateTimePicker
+      ' may ignore BackColor, so the text keeps the cell's own fore colour, which shows on white.
+      Me.ForeColor = dataGridViewCellStyle.ForeColor
       Me.BackColor = dataGridViewCellStyle.SelectionBackColor
    End Sub
 

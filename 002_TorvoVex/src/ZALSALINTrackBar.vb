@@ -166,13 +166,21 @@ Public Class ZALSALINTrackBar
 
     Protected Overrides Function IsInputKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
         Select Case (keyData)
-            ' Returning True keeps Left and Right from moving focus. The value changes here,
-            ' through the clamping setter.
-            Case Keys.Left : Value -= mIncStep : Return True
-            Case Keys.Right : Value += mIncStep : Return True
+            ' Returning True keeps Left and Right from moving focus. The value changes in
+            ' OnKeyDown, as IsInputKey may be asked more than once for one key press.
+            Case Keys.Left, Keys.Right : Return True
         End Select
         Return MyBase.IsInputKey(keyData)
     End Function
+
+    Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
+        MyBase.OnKeyDown(e)
+        ' Through the clamping setter.
+        Select Case (e.KeyData)
+            Case Keys.Left : Value -= mIncStep
+            Case Keys.Right : Value += mIncStep
+        End Select
+    End Sub
 
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
         MyBase.OnMouseDown(e)

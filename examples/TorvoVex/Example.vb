@@ -108,6 +108,8 @@ Public Module Example
         Dim trad As New TradTextBox With {.Width = 300, .Languages = {"IT", "EN"}}
         trad.AddTrad("IT", "Sedia")
         trad.AddTrad("EN", "Chair")
+        trad.SetCurrentLanguage("IT")
+        AddHandler trad.ValueChanged, Sub() Console.WriteLine("TradTextBox " & String.Join(" ", trad.LanguagesDictionary.Select(Function(t) t.Key & "=" & t.Value)))
         side.Controls.Add(trad)
 
         Dim testo As New ZalsalinButton With {.Text = "Testo...", .Width = 200}
@@ -149,6 +151,8 @@ Public Module Example
         Dim zoom As New ToolStripTrackBar
         AddHandler zoom.Scroll, Sub() Console.WriteLine("ToolStripTrackBar " & zoom.Value)
         barra.Items.Add(zoom)
+        ' Mono's ToolStrip keeps its own height whatever the item's, so it is given the track bar's.
+        barra.MinimumSize = New Size(0, zoom.Control.Height + 4)
         altri.Controls.Add(barra)
 
         Dim interruttore As New ZALSALINOnOff With {.Width = 100, .Height = 24, .onText = "Si", .offText = "No"}
