@@ -39,8 +39,9 @@ Public Module Host
                 Continue For
             ElseIf name.Equals("FrmCad", StringComparison.OrdinalIgnoreCase) Then
                 Dim sagoma As String = parts(1)
-                Dim res = New RenteZa.FrmCad().ShowDialog(sagoma, parts(2))
-                Console.WriteLine("FrmCad -> " & res.ToString)
+                Using frm As New RenteZa.FrmCad()
+                    Console.WriteLine("FrmCad -> " & frm.ShowDialog(sagoma, parts(2)).ToString)
+                End Using
                 Console.WriteLine("  sagoma = " & sagoma)
                 Continue For
             End If
