@@ -293,8 +293,8 @@ Partial Public Class CadPanel
                 Next
                 mProject.CheckPolygons()
                 Center()
-                ' The pushed snapshot is the imported document, not mProject.
-                mUndoRedo.Push(dxf, "Nuova Importazione")
+                ' The pushed snapshot is the working project with the ghost layers.
+                mUndoRedo.Push(mProject, "Nuova Importazione")
                 RaiseEvent Imported(Me, EventArgs.Empty)
                 Return True
             Case Else
@@ -364,11 +364,11 @@ Partial Public Class CadPanel
             Dim maxId As Integer = 0
 
             For i = 0 To mProject.Layers.Count - 1
+                maxId = Math.Max(maxId, mProject.Layers(i).ID)
                 If mProject.Layers(i).Name = layname Then
                     lay = mProject.Layers(i)
-                    ' The loop stops at the first layer with a matching name. maxId is only raised
-                    ' on a match, so a newly created layer always gets ID 100.
-                    maxId = Math.Max(maxId, mProject.Layers(i).ID)
+                    ' The loop stops at the first layer with a matching name. maxId is raised for
+                    ' every layer checked, so a newly created layer gets an ID above all others.
                     Exit For
                 End If
             Next
@@ -521,22 +521,29 @@ Partial Public Class CadPanel
                 mDocument = New Printing.PrintDocument
                 If preview Then
                     Lock()
-                    Dim p As PrintPreviewDialog = New PrintPreviewDialog
-                    p.Document = mDocument
-                    p.ShowDialog(Me)
-                    Unlock(True)
+                    Try
+                        Using p As PrintPreviewDialog = New PrintPreviewDialog
+                            p.Document = mDocument
+                            p.ShowDialog(Me)
+                        End Using
+                    Finally
+                        Unlock(True)
+                    End Try
                 Else
                     If printdirect Then
                         mDocument.Print()
                     Else
                         Lock()
-                        Dim d As PrintDialog = New PrintDialog
-                        d.Document = mDocument
-                        If d.ShowDialog(Me) = DialogResult.OK Then
-                            mDocument.Print()
-                        End If
-
-                        Unlock(True)
+                        Try
+                            Using d As PrintDialog = New PrintDialog
+                                d.Document = mDocument
+                                If d.ShowDialog(Me) = DialogResult.OK Then
+                                    mDocument.Print()
+                                End If
+                            End Using
+                        Finally
+                            Unlock(True)
+                        End Try
                     End If
                 End If
                 Return True
@@ -553,14 +560,15 @@ Partial Public Class CadPanel
             ' An existing file is deleted before drawing, so if a later step fails, no file is
             ' left at that path.
             If IO.File.Exists(filename) Then IO.File.Delete(filename)
-            Dim b As New Bitmap(w, h)
-            Dim r As RectangleF = New RectangleF(0, 0, w, h)
-            Using g = Graphics.FromImage(b)
-                ' backcolor is a packed ARGB value, so its alpha byte also applies.
-                g.Clear(Color.FromArgb(backcolor))
-                drawToGraphics(g, r)
+            Using b As New Bitmap(w, h)
+                Dim r As RectangleF = New RectangleF(0, 0, w, h)
+                Using g = Graphics.FromImage(b)
+                    ' backcolor is a packed ARGB value, so its alpha byte also applies.
+                    g.Clear(Color.FromArgb(backcolor))
+                    drawToGraphics(g, r)
+                End Using
+                b.Save(filename)
             End Using
-            b.Save(filename)
 
         Catch ex As Exception
             Return False
@@ -631,8 +639,8 @@ Partial Public Class CadPanel
     Public Sub zoomOut()
         If mPainter IsNot Nothing Then
 
-            ' Anchored at the centre of the panel. Here the Y correction is always subtracted,
-            ' whatever the InvertiY setting.
+            ' Anchored at the centre of the panel. The Y correction changes sign with the
+            ' InvertiY setting, as in OnMouseWheel.
             Dim p, p1 As PointF
             p.X = Me.Width / 2
             p.Y = Me.Height / 2
@@ -640,7 +648,11 @@ Partial Public Class CadPanel
             mPainter.Zoom = mPainter.Zoom / 1.1
             p = mPainter.Convert(p)
             mPainter.Offsetx += (p.X - p1.X) * mPainter.Zoom
-            mPainter.Offsety -= (p.Y - p1.Y) * mPainter.Zoom
+            If (DirectCast(mPainter, dcPainter).InvertiY) Then
+                mPainter.Offsety -= (p.Y - p1.Y) * mPainter.Zoom
+            Else
+                mPainter.Offsety += (p.Y - p1.Y) * mPainter.Zoom
+            End If
         End If
         Refresh()
 
@@ -655,7 +667,11 @@ Partial Public Class CadPanel
             mPainter.Zoom = mPainter.Zoom * 1.1
             p = mPainter.Convert(p)
             mPainter.Offsetx += (p.X - p1.X) * mPainter.Zoom
-            mPainter.Offsety -= (p.Y - p1.Y) * mPainter.Zoom
+            If (DirectCast(mPainter, dcPainter).InvertiY) Then
+                mPainter.Offsety -= (p.Y - p1.Y) * mPainter.Zoom
+            Else
+                mPainter.Offsety += (p.Y - p1.Y) * mPainter.Zoom
+            End If
         End If
         Refresh()
 
@@ -766,10 +782,12 @@ Partial Public Class CadPanel
         mLastMouseMove = Environment.TickCount
 
         If Not mNoEntry Then
-            ' Moves are dropped until the pointer leaves a 10-pixel box around the last mouse-down
-            ' point, so a click with a little jitter does not start a drag. Once a move gets past
-            ' that box, mNoEntry stays set until the next mouse down or double click resets it.
-            If Environment.TickCount + 300 < mMouseDownTime OrElse (Math.Abs(mMouseDownPos.X - e.Location.X) <= 10 AndAlso Math.Abs(mMouseDownPos.Y - e.Location.Y) <= 10) Then
+            ' Moves are dropped for 300 ms after the last mouse down and until the pointer leaves
+            ' a 10-pixel box around its point, so a click with a little jitter does not start a
+            ' drag. The tick difference is taken modulo 2^32, so it holds across the tick count's
+            ' wrap. Once a move gets past both, mNoEntry stays set until the next mouse down or
+            ' double click resets it.
+            If ((CLng(Environment.TickCount) - mMouseDownTime) And &HFFFFFFFFL) < 300 OrElse (Math.Abs(mMouseDownPos.X - e.Location.X) <= 10 AndAlso Math.Abs(mMouseDownPos.Y - e.Location.Y) <= 10) Then
                 Return
             End If
         End If
