@@ -59,8 +59,8 @@ Public Structure Circle
             y1 = (-Math.Sqrt(dz) - b) / 2
             y2 = (Math.Sqrt(dz) - b) / 2
             Return New Single() {RoundResult(y1), RoundResult(y2)}
-        ElseIf -dz > 2 / 10 ^ 4 Then
-            'se la differenza è maggiore di due diezmillesimi il 
+        ElseIf -dz <= 2 / 10 ^ 4 Then
+            'se la differenza non è maggiore di due diezmillesimi il 
             'valore può e deve essere considerato zero, ma per evitare
             'errori di rappresentazione devo utilizzare 0.0002 
             'come valore di differenza ed evito di cercare la radice
@@ -268,7 +268,7 @@ Public Structure Circle
             ' 200 = 8*25. It is zero only for concentric circles.
             mDen = 2 * (a1 ^ 2 - 2 * a1 * a2 + b1 ^ 2 - 2 * b1 * b2 + a2 ^ 2 + b2 ^ 2)
             ' The 0.0001 slack keeps externally tangent circles from being rejected by rounding.
-            If Geometry.GetPointsDistance(c2.Center, Me.Center) <= (c2.Radius + Radius) + 0.0001 AndAlso Math.Abs(mDen) > 0.0001 Then
+            If Geometry.GetPointsDistance(c2.Center, Me.Center) <= (c2.Radius + Radius) + 0.0001 AndAlso Geometry.GetPointsDistance(c2.Center, Me.Center) >= Math.Abs(c2.Radius - Radius) - 0.0001 AndAlso Math.Abs(mDen) > 0.0001 Then
                 Dim Valid As Boolean = True
                 ' The same radicand appears in all four coordinates; a value below mSqrt's margin
                 ' sets Valid to False.
@@ -356,9 +356,10 @@ Public Structure Circle
         Dim m12 As Single = dlt12 / dlt12x
         Dim m23 As Single = dlt23 / dlt23x
 
-        ' Equal slopes mean the points are collinear; center, radius and bounds are then left as
-        ' they were.
+        ' Equal slopes mean the points are collinear; the radius is then set to -1 and center and
+        ' bounds are left as they were.
         If Math.Abs(m12 - m23) <= 0.000000001 Then
+            mRadius = -1
             Return -1    'tutti i punti sono sulla stessa retta
         End If
         mCenter.X = (m12 * m23 * (pt1.Y - pt3.Y) + m23 * (pt1.X + pt2.X) - m12 * (pt2.X + pt3.X)) / (2 * (m23 - m12))
