@@ -176,9 +176,10 @@ Public Class DialogBorderExplorer
 
     End Sub
 
-    Private Sub dg_KeyUp(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles dg.KeyUp
+    Private Sub dg_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles dg.KeyDown
         If Not dg.CurrentCell Is Nothing Then
             If e.KeyCode = Keys.Enter OrElse e.KeyCode = Keys.Space Then
+                e.Handled = True
                 doClick(dg.CurrentCell.ColumnIndex, dg.CurrentCell.RowIndex, True)
             End If
         End If
