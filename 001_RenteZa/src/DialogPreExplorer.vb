@@ -143,7 +143,7 @@ Public Class DialogPreExplorer
     Private Sub doClick(ByVal columnIndex As Integer, ByVal rowindex As Integer, ByVal dblclick As Boolean)
         ' After a folder opens, clicks are ignored for 300 ms so the rest of a double-click
         ' doesn't act on the new grid.
-        If mLastClick + 300 <= Environment.TickCount Then
+        If mLastClick = -1 OrElse ((CLng(Environment.TickCount) - mLastClick) And &HFFFFFFFFL) >= 300 Then
             If columnIndex >= 0 AndAlso rowindex >= 0 Then
                 Dim item As dcScriptExplorerItem = dg.Rows(rowindex).Cells(columnIndex).Tag
                 If Not item Is Nothing Then
@@ -161,9 +161,10 @@ Public Class DialogPreExplorer
             End If
         End If
     End Sub
-    Private Sub dg_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dg.KeyUp
+    Private Sub dg_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dg.KeyDown
         If Not dg.CurrentCell Is Nothing Then
             If e.KeyCode = Keys.Enter OrElse e.KeyCode = Keys.Space Then
+                e.Handled = True
                 doClick(dg.CurrentCell.ColumnIndex, dg.CurrentCell.RowIndex, True)
             End If
         End If
