@@ -1,9 +1,12 @@
 Public Class DialogRectangle
 
+    Private _baseText As String
+
     Public Sub New()
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        _baseText = Text
 
         ' Add any initialization after the InitializeComponent() call.
         txLen.Text = dcGlob.mis2str(200.0F)
@@ -28,6 +31,7 @@ Public Class DialogRectangle
         ' Visibility is set on every call because the same instance is reused and keeps its last
         ' state.
         pnlRaccordo.Visible = False
+        Text = dcGlob.trad(_baseText)
         Return MyBase.ShowDialog(owner)
     End Function
     ''' <summary>
@@ -35,12 +39,15 @@ Public Class DialogRectangle
     ''' </summary>
     Public Function showDialog(ByVal owner As System.Windows.Forms.IWin32Window) As System.Windows.Forms.DialogResult
         pnlRaccordo.Visible = False
+        Text = dcGlob.trad(_baseText)
         Return MyBase.ShowDialog(owner)
     End Function
     Public Function showDialog(ByVal owner As System.Windows.Forms.IWin32Window, ByVal smuss As Boolean) As System.Windows.Forms.DialogResult
         pnlRaccordo.Visible = smuss
         If smuss Then
             Text = dcGlob.trad("Rettangolo smussato")
+        Else
+            Text = dcGlob.trad(_baseText)
         End If
         Return MyBase.ShowDialog(owner)
     End Function
