@@ -82,7 +82,7 @@ Public Class DialogXY
 
     Public Shared Function isValidItem(ByVal item As IdcElement) As Boolean
         If TypeOf item Is dcPolyline Then Return True
-        If TypeOf item Is dcCircle Then Return True
+        If TypeOf item Is dcGuidecircle Then Return True
         Return False
     End Function
 
