@@ -132,7 +132,8 @@ Public Class FormStyler
         End If
         mJustTranslated.Add(ctrl, True)
         '
-        If Not (ctrl.ContextMenuStrip Is Nothing) Then
+        If Not (ctrl.ContextMenuStrip Is Nothing) AndAlso Not mJustTranslated.ContainsKey(ctrl.ContextMenuStrip) Then
+            mJustTranslated.Add(ctrl.ContextMenuStrip, True)
             OnTranslateContextMenuStrip(ctrl.ContextMenuStrip)
         End If
         '
@@ -159,7 +160,7 @@ Public Class FormStyler
             c.offText = TranslateText(c.offText)
         ElseIf TypeOf ctrl Is UserControl Then
             ctrl.Text = TranslateText(ctrl.Text)
-        ElseIf TypeOf ctrl Is Panel Then
+        ElseIf TypeOf ctrl Is Panel AndAlso Not TypeOf ctrl Is TabPage Then
             ctrl.Text = TranslateText(ctrl.Text)
         ElseIf TypeOf ctrl Is SplitContainer Then
             ' Only the two panels are visited; the Exit Sub skips the generic loop over the
@@ -197,7 +198,8 @@ Public Class FormStyler
         Else
             If TypeOf ctrl Is Form Then
                 Dim f As Form = ctrl
-                If Not (f.MainMenuStrip Is Nothing) Then
+                If Not (f.MainMenuStrip Is Nothing) AndAlso Not mJustTranslated.ContainsKey(f.MainMenuStrip) Then
+                    mJustTranslated.Add(f.MainMenuStrip, True)
                     OnTranslateMenuStrip(f.MainMenuStrip)
                 End If
             End If
