@@ -201,7 +201,7 @@ Public Class FrmCad
             If TypeOf st Is dcPolyline Then
                 e.Graphics.DrawImage(ImageList24.Images(5), rimg)
             ElseIf TypeOf st Is dcGuideline Then
-                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_LINEA), rimg)
+                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_GLINEA), rimg)
             ElseIf TypeOf st Is dcGuidecircle Then
                 e.Graphics.DrawImage(ImageList24.Images(0), rimg)
             ElseIf TypeOf st Is dcFreeDimension Then
@@ -536,6 +536,7 @@ Public Class FrmCad
                 ' clash, or on any exception, the function returns Nothing.
                 If mProject.Layers(i).Name.Equals(name, StringComparison.InvariantCultureIgnoreCase) Then
                     MessageBox.Show("Il layer esiste già", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    mProject.CmdEngine.EndExternalOperation()
                     Return Nothing
                 End If
                 newid = Math.Max(newid, mProject.Layers(i).ID)
