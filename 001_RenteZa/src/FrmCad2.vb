@@ -127,12 +127,13 @@ Public Class FrmCad2
             ' silently.
             Dim poly As dcPolyline = el
 
-            Dim dlg As New DialogBorderExplorer(Me.CadPanel.Painter.borderManager)
+            Using dlg As New DialogBorderExplorer(Me.CadPanel.Painter.borderManager)
 
-            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
-            poly.BrColorLabel(el.Selected.Index1) = dlg.selectedBorder.key
-            Me.CadPanel.Refresh()
-            bindSelection()
+                If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
+                poly.BrColorLabel(el.Selected.Index1) = dlg.selectedBorder.key
+                Me.CadPanel.Refresh()
+                bindSelection()
+            End Using
 
         Catch ex As Exception
             Return
@@ -267,6 +268,7 @@ Public Class FrmCad2
                 ' Names are compared ignoring case, so "ghost" counts as a duplicate of "Ghost".
                 If prj.Layers(i).Name.Equals(name, StringComparison.InvariantCultureIgnoreCase) Then
                     dcGlob.messageBox(Me, "Il layer esiste già", "Avviso", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    prj.CmdEngine.EndExternalOperation()
                     Return Nothing
                 End If
                 max = Math.Max(max, prj.Layers(i).ID)
