@@ -42,7 +42,7 @@ Public Class Geometry
         Dim res As Integer = Index - decvalue
 
         If res < 0 Then
-            res = count - decvalue
+            res = count + res
         End If
         Return res
     End Function
