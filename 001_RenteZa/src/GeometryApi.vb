@@ -120,10 +120,12 @@ Public Class GeometryApi
 
                 Dim ReferralUri As System.Uri = New System.Uri(currentdir)
                 Dim RelativeUri As System.Uri = ReferralUri.MakeRelativeUri(BaseUri)
-                ' The relative URI is taken against currentdir as a file, so its last folder
-                ' reappears, and ".." steps back over it. For example, currentdir C:\a\b and
-                ' C:\a\b\c.txt give ..\b\c.txt.
-                Dim relatpath As String = Path.Combine("..", Uri.UnescapeDataString(RelativeUri.ToString)).Replace("/", "\")
+                ' Without a trailing separator the relative URI is taken against currentdir as a
+                ' file, so its last folder reappears, and ".." steps back over it. For example,
+                ' currentdir C:\a\b and C:\a\b\c.txt give ..\b\c.txt; C:\a\b\ gives c.txt.
+                Dim relatpath As String = Uri.UnescapeDataString(RelativeUri.ToString)
+                If Not ReferralUri.AbsolutePath.EndsWith("/") Then relatpath = Path.Combine("..", relatpath)
+                relatpath = relatpath.Replace("/", "\")
 
                 Return relatpath
             End If
