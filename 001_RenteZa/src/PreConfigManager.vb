@@ -99,6 +99,7 @@ Public Class PreConfigManager
 
         ' Clears the cache so the next list shows the new file.
         invalidate()
+        resp = True
         Return resp
     End Function
     ''' <summary>
