@@ -205,9 +205,9 @@ Public Class dcAngularDimension
             p.X += Ref.X
             p.Y += Ref.Y
             mPoint(i).Point = p
-            ' Mirroring reverses orientation, so the order is reversed too: afterwards the former
-            ' point 3 sits at index 0 and point 0 at index 3.
-            pp2(mPoint.Length - 1 - i) = mPoint(i)
+            ' Mirroring keeps the point order: the vertex stays at index 0 and the bisector
+            ' point at index 3.
+            pp2(i) = mPoint(i)
         Next
         mPoint = pp2
         Return True
