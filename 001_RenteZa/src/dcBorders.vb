@@ -137,6 +137,7 @@ Public Class dcBorderManager
     Public Sub load(path As String, txt As String)
         clearUsed()
         mDicBorders.Clear()
+        mListBorders.Clear()
         ' Dropping LF and then splitting on CR accepts CRLF line ends.
         Dim lines() As String = txt.Replace(vbLf, "").Split(vbCr)
 
@@ -158,7 +159,7 @@ Public Class dcBorderManager
                     ' On duplicate keys the first line wins.
                     If (Not mDicBorders.ContainsKey(key)) Then
                         Dim col As Integer = Color.Magenta.ToArgb()
-                        Integer.TryParse(rgb, col)
+                        If Not Integer.TryParse(rgb, col) Then col = Color.Magenta.ToArgb()
                         ' A relative name is resolved against the folder. An empty name means no
                         ' image.
                         If (bmpfilename.Length > 0) Then
