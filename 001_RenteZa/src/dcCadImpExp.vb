@@ -6,9 +6,10 @@ Public Class dcCadImpExp
     Public Function Import(ByVal filename As String) As dcDocument
         Dim ser As dcSerializer = dcSerializer.create(Nothing)
         Try
-            Dim stream As New FileStream(filename, FileMode.Open, FileAccess.Read)
-            ser.open(New StreamReader(stream))
-            stream.Close()
+            Using stream As New FileStream(filename, FileMode.Open, FileAccess.Read)
+                ser.open(New StreamReader(stream))
+                stream.Close()
+            End Using
             Dim doc As dcDocument = New dcDocument
             Dim iter As dcSerializer = ser.readSer("DOC")
             ' A file with no DOC section still yields an empty document, and the miss goes to the
@@ -33,10 +34,11 @@ Public Class dcCadImpExp
             ser.write("DOC", iter)
             ' FileMode.Create empties an existing file at once, so an error while saving leaves it
             ' incomplete; False is then returned.
-            Dim stream As New FileStream(filename, FileMode.Create, FileAccess.Write)
-            ser.save(New StreamWriter(stream))
-            stream.Flush()
-            stream.Close()
+            Using stream As New FileStream(filename, FileMode.Create, FileAccess.Write)
+                ser.save(New StreamWriter(stream))
+                stream.Flush()
+                stream.Close()
+            End Using
             If ser.hasLog Then MessageBox.Show(ser.getLog)
             Return True
         Catch ex As Exception
@@ -52,7 +54,7 @@ Public Class dcCadImpExp
             ser.write("DOC", iter)
             Return ser.ToString
         Catch ex As Exception
-            Return ex.Message
+            Return Nothing
         End Try
     End Function
 End Class
