@@ -626,6 +626,7 @@ Public Class dcReferenceDimension
     Public Function Copy(ByVal doc As dcDocument, ByVal lay As dcLayer) As IdcElement Implements IdcElement.Copy
         Dim el As New dcReferenceDimension(lay)
         el.Text = Me.Text
+        el.IsARadius = Me.IsARadius
         For i As Integer = 0 To mPoint.Length - 1
             el.mPoint(i) = mPoint(i)
         Next
@@ -661,7 +662,8 @@ Public Class dcReferenceDimension
         If Not res.Result Then
             Dim l As New Line(Me.Point(0), Me.Point(1))
             Dim d As Single = l.GetDistance(p)
-            If Math.Pow(d / 2.0F, 2) < cc.PowTollerance Then
+            If Math.Pow(d / 2.0F, 2) < cc.PowTollerance _
+                AndAlso Geometry.SegmentContains(Me.Point(0), Me.Point(1), p, Math.Sqrt(cc.PowTollerance)) Then
                 res.sType = ContainsResult.SelType.All
                 res.Index1 = -1 : res.Index2 = -1 : res.Distance = CSng(Math.Pow(d * 2.0F, 2))
                 res.Result = True
@@ -813,7 +815,7 @@ Public Class dcExplorer
             Else
                 s = value.ToString
             End If
-            s = InputBox("Imposta", s)
+            s = InputBox("Imposta", DefaultResponse:=s)
             ' An empty reply, which is also what InputBox returns on Cancel, keeps the old value,
             ' so this editor can never set an empty text.
             If s.Length > 0 Then
