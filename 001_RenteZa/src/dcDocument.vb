@@ -149,9 +149,9 @@ Public Class dcDocument
         While enu.Read(True, True, False, True)
             If TypeOf enu.Current Is dcPolyline Then
                 Dim pt() As PointF = CType(enu.Current, dcPolyline).GetPolyline
-                For i As Integer = 0 To pt.Length - 1
-                    ' The index wraps with Mod, so the segment from the last point back to the
-                    ' first is always tested, whether the polyline is open or not.
+                For i As Integer = 0 To pt.Length - If(CType(enu.Current, dcPolyline).isOpen, 2, 1)
+                    ' The index wraps with Mod, so for a closed polyline the segment from the last
+                    ' point back to the first is also tested.
                     Dim l As New Line(pt(i), pt((i + 1) Mod pt.Length))
                     Dim dist As Single = l.GetDistance(p)
                     ' The squared distance is compared with ck.PowTollerance, so no square root of
