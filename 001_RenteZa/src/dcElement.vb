@@ -253,10 +253,10 @@ Public Class dcGuideline
         Dim r As New RectangleF
         If mPoint.Length > 0 Then
             Dim pt1, pt2 As PointF
-            pt1.X = mPoint(0).Point.X
-            pt1.Y = mPoint(0).Point.Y
-            pt2.X = mPoint(0).Point.X
-            pt2.Y = mPoint(0).Point.Y
+            pt1.X = Math.Min(mPoint(0).Point.X, mPoint(1).Point.X)
+            pt1.Y = Math.Min(mPoint(0).Point.Y, mPoint(1).Point.Y)
+            pt2.X = Math.Max(mPoint(0).Point.X, mPoint(1).Point.X)
+            pt2.Y = Math.Max(mPoint(0).Point.Y, mPoint(1).Point.Y)
             r.Location = pt1
             r.Width = pt2.X - pt1.X
             r.Height = pt2.Y - pt1.Y
