@@ -14,28 +14,30 @@ Public Class dcEmfExport
         ' The panel's device context is the reference device for the metafile's resolution and
         ' units.
         Dim hdc As IntPtr = g.GetHdc()
+        Dim ok As Boolean = True
         Try
 
 
             ' EmfPlusDual writes both EMF+ and plain EMF records, so readers without GDI+ support
             ' can still draw it.
-            Dim mt As New System.Drawing.Imaging.Metafile(hdc, Imaging.EmfType.EmfPlusDual, filename)
-            Dim g2 As Graphics = Graphics.FromImage(mt)
+            Using mt As New System.Drawing.Imaging.Metafile(hdc, Imaging.EmfType.EmfPlusDual, filename)
+                Using g2 As Graphics = Graphics.FromImage(mt)
 
-            g2.SmoothingMode = SmoothingMode.HighQuality
+                    g2.SmoothingMode = SmoothingMode.HighQuality
 
-            ' Draws the image to the Metafile.
-            cad.drawToGraphics(g2, rect)
-            g2.Dispose()
-            mt.Save(filename)
+                    ' Draws the image to the Metafile.
+                    cad.drawToGraphics(g2, rect)
+                End Using
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            ok = False
         Finally
             ' The handle is released even when drawing throws, before g is disposed.
             g.ReleaseHdc(hdc)
         End Try
         g.Dispose()
-        Return True
+        Return ok
     End Function
 
 End Class
