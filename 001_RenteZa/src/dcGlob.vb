@@ -28,6 +28,6 @@ Public Class dcGlob
   End Function
 
   Public Shared Function messageBox(ByVal owner As System.Windows.Forms.IWin32Window, ByVal text As String, ByVal caption As String, ByVal buttons As System.Windows.Forms.MessageBoxButtons, ByVal icon As System.Windows.Forms.MessageBoxIcon, ByVal ParamArray prs() As String) As System.Windows.Forms.DialogResult
-    Return Windows.Forms.MessageBox.Show(owner, trad(text), trad(caption), buttons, icon)
+    Return Windows.Forms.MessageBox.Show(owner, If(prs IsNot Nothing AndAlso prs.Length > 0, String.Format(trad(text), prs), trad(text)), trad(caption), buttons, icon)
   End Function
 End Class
