@@ -158,7 +158,7 @@ Public Class dcGuidecircle
             pt2.Y = pt2.Y + axis.Y
             mPoint(i).Point = pt2
 
-            pt00(mPoint.Length - 1 - i) = mPoint(i)
+            pt00(i) = mPoint(i)
         Next
         mPoint = pt00
         Return True
