@@ -94,7 +94,9 @@ Public Class dcImage
       If sFilename.Length > 0 Then
         Dim bs As New System.IO.BufferedStream(New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read))
         Try
-          sBitmap = System.Drawing.Image.FromStream(bs)
+          Using img As System.Drawing.Image = System.Drawing.Image.FromStream(bs)
+            sBitmap = New Bitmap(img)
+          End Using
         Catch ex As Exception
           sBitmap = Nothing
           Return False
@@ -183,9 +185,11 @@ Public Class dcImage
       p.X += pext.X
       p.Y += pext.Y
       mPoint(i).Point = p
-      ' Stored in reverse order: the mirrored point i ends at index 3 - i.
-      lstd(mPoint.Length - 1 - i) = mPoint(i)
+      ' Stored in the same order, so each mirrored point keeps its role.
+      lstd(i) = mPoint(i)
     Next
+    rot.Dispose()
+    revrot.Dispose()
     mPoint = lstd
     Return True
   End Function
@@ -415,6 +419,7 @@ Public Class dcImage
       rot.TransformPoints(lst)
       mPoint(j).Point = lst(0)
     Next
+    rot.Dispose()
     Return True
   End Function
 
@@ -490,7 +495,7 @@ Public Class dcImage
     If scalax <= 0.0001 Then scalax = 1.0
     If scaley <= 0.0001 Then scaley = 1.0
     Dim pImg As PointF = Me.Point(0)
-    If loadBitmap(file) Then
+    If loadBitmap(file) AndAlso sBitmap IsNot Nothing Then
       mPoint(0).Point = pImg
       Dim rot As New Matrix
       rot.Rotate(angle * CSng(180.0 / Math.PI))
