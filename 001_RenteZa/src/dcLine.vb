@@ -185,6 +185,8 @@ Public Class dcLine
             ' Reversed storage: after mirroring, Point(0) is the old Point(1).
             t(mPoint.Length - 1 - i) = mPoint(i)
         Next
+        m.Dispose()
+        m2.Dispose()
         mPoint = t
         Return True
     End Function
@@ -234,6 +236,7 @@ Public Class dcLine
             m.TransformPoints(vArr)
             mPoint(i).Point = vArr(0)
         Next
+        m.Dispose()
         Return True
     End Function
 
