@@ -290,6 +290,7 @@ Public Class dcPainter
         mt.Rotate(rot / Math.PI * 180)
 
         mt.TransformPoints(pts)
+        mt.Dispose()
 
         For i As Integer = 0 To pts.Length - 1
             pts(i) = cp(pts(i))
@@ -321,6 +322,7 @@ Public Class dcPainter
         mt.Rotate(rot / Math.PI * 180)
 
         mt.TransformPoints(pts)
+        mt.Dispose()
 
         For i As Integer = 0 To pts.Length - 1
             pts(i) = cp(pts(i))
@@ -1323,6 +1325,7 @@ Public Class dcPainter
                     cmatrix.Matrix33 = 0.5!
                     ab.SetColorMatrix(cmatrix)
                     g.DrawImage(img, dr1, 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, ab)
+                    ab.Dispose()
                 Else
                     g.DrawImage(img, dr1)
                 End If
@@ -2037,10 +2040,14 @@ Public Class dcPainter
 
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
-        ' Only the pen sets are released, and repeated calls do nothing.
+        ' The pen sets and fonts are released, and repeated calls do nothing.
         If Not Me.disposedValue Then
             dpensUnlock.Dispose()
             dpensLock.Dispose()
+            If mFontTop IsNot Nothing Then mFontTop.Dispose()
+            If mFont IsNot Nothing Then mFont.Dispose()
+            If mFontBold IsNot Nothing Then mFontBold.Dispose()
+            If mFontSmall IsNot Nothing Then mFontSmall.Dispose()
         End If
         Me.disposedValue = True
     End Sub
