@@ -173,6 +173,10 @@ Public Class dcPens
         SelPen.Dispose()
         RedDot.Dispose()
         BrushLightGrayTrasp.Dispose()
+        ClosedRedPoly.Dispose()
+        ClosedBluePoly.Dispose()
+        ClosedGreenPoly.Dispose()
+        ClosedVioletPoly.Dispose()
 
     End Sub
 
