@@ -321,6 +321,7 @@ Public Class dcPoint
             ' right of the point.
             vl = CSng(Math.Pow(p.X - mPoint(0).Point.X - 10 / cc.Zoom, 2) + Math.Pow(p.Y - mPoint(0).Point.Y, 2))
             If vl < cc.PowTollerance Then
+                ret.Result = True
                 ret.Index1 = 0
                 ret.Distance = vl
             End If
