@@ -54,7 +54,8 @@ Public Class dcPolyline
         End Get
     End Property
     ''' <summary>
-    ''' Fails without touching the shape when fewer than 3 points are stored. Every other key is
+    ''' Fails without touching the shape when fewer points are stored than Check needs (2 for an
+    ''' open outline, 3 for a closed one). Every other key is
     ''' read with the current value as the default, so a missing key leaves that field as it is.
     ''' </summary>
     Public Function Deserialize(ByVal ser As dcSerializer) As Boolean Implements IdcElement.Deserialize
@@ -62,7 +63,7 @@ Public Class dcPolyline
 
         'Get el brdini
         brdini = ser.readPoints("PTS")
-        If (brdini Is Nothing OrElse brdini.Length < 3) Then
+        If (brdini Is Nothing OrElse brdini.Length < If(ser.readBool("OPEN", isOpen), 2, 3)) Then
             ser.log(Me.GetType().Name, "PTS<3")
             Deserialize = False
             Exit Function
@@ -314,7 +315,14 @@ Public Class dcPolyline
             sb.Append("FO")
         End If
 
-        While i < mPoint.Length
+        ' When point 0 is an Arc point, its arc is written at i = 0 and already covers the last
+        ' point, so the loop stops before it.
+        Dim iEnd As Integer = mPoint.Length
+        If iEnd > 1 AndAlso mPoint(0).PointType = PointTypes.Arc Then
+            iEnd -= 1
+        End If
+
+        While i < iEnd
             If (sb.Length > 0) Then
                 sb.Append(sep)
             End If
@@ -514,7 +522,7 @@ Public Class dcPolyline
                         isArco = True
                     End If
                 End If
-                If isArco = False Then
+                If isArco = False AndAlso mPoint(i).PointType <> PointTypes.Arc Then
                     vL.Add(mPoint(i))
                     isArco = False
                 End If
@@ -877,6 +885,7 @@ Public Class dcPolyline
                 mHilight.Index1 = 0
 
                 CheckOrentationDblPoints()
+                Return True
 
 
             End If
@@ -1467,6 +1476,7 @@ Public Class dcPolyline
             p.mBaseType = mBaseType
             p.mOrigin = mOrigin
 
+            p.jobKey = jobKey
             If (Math.Abs(aumento) > 0.0001) Then
                 p.jobKey = String.Empty
             End If
@@ -2108,26 +2118,27 @@ Public Class dcPolyline
 
         Next
 
-        ' The axes are directions, so they are moved to the origin to be rotated as points, moved
+        ' The axes are directions, so they are moved to refpoint to be rotated as points, moved
         ' back and normalized again.
-        mAxisA.X += mOrigin.X
-        mAxisA.Y += mOrigin.Y
-        mAxisB.X += mOrigin.X
-        mAxisB.Y += mOrigin.Y
+        mAxisA.X += refpoint.X
+        mAxisA.Y += refpoint.Y
+        mAxisB.X += refpoint.X
+        mAxisB.Y += refpoint.Y
         lp(0) = mAxisA
         rm.TransformPoints(lp)
         mAxisA = lp(0)
         lp(0) = mAxisB
         rm.TransformPoints(lp)
         mAxisB = lp(0)
-        mAxisA.X -= mOrigin.X
-        mAxisA.Y -= mOrigin.Y
-        mAxisB.X -= mOrigin.X
-        mAxisB.Y -= mOrigin.Y
+        mAxisA.X -= refpoint.X
+        mAxisA.Y -= refpoint.Y
+        mAxisB.X -= refpoint.X
+        mAxisB.Y -= refpoint.Y
 
         mAxisA = Geometry.NormalizePointF(mAxisA)
         mAxisB = Geometry.NormalizePointF(mAxisB)
 
+        rm.Dispose()
         Return True
     End Function
     ''' <summary>
@@ -2706,6 +2717,8 @@ PointF
         mAxisA = Geometry.NormalizePointF(mAxisA)
         mAxisB = Geometry.NormalizePointF(mAxisB)
 
+        rm.Dispose()
+        rm2.Dispose()
         Return True
     End Function
     ''' <summary>
