@@ -84,7 +84,7 @@ Public Class dcSagImpExp
     End Function
 
     Public Function AssociaInfo(ByVal doc As dcDocument, ByVal info As String, ByVal only1Sag As Boolean, ByVal layname As String) As Boolean
-        Dim infosag As String() = info.Split(New Char() {","c})
+        Dim infosag As String() = info.Replace(vbCrLf, ",").Split(New Char() {","c})
         Dim iter As dcEnumerator = doc.GetEnumeraror
         Dim aryfore As New List(Of dcPolyline)
         Dim aryori As New List(Of dcPolyline)
@@ -288,7 +288,7 @@ Public Class dcSagImpExp
                     d1y = Calcola(vt(pos + 2))
                     dmx = Calcola(vt(pos + 3))
                     dmy = Calcola(vt(pos + 4))
-                    If Mid(vt(pos), 2) = "T" Then
+                    If Mid(vt(pos), 2, 1) = "T" Then
                         isrounded = 1
                         rad = CInt(Val(Mid(vt(pos), 3)))
                     Else
@@ -361,6 +361,7 @@ Public Class dcSagImpExp
                         isOpen.Add(False)
                         ResIsForo.Add(IsForo)
                         result.Add(vert)
+                        vert = New List(Of dcPointF)
                     End If
                     pos = pos + 4
                 Case "A" To "Az"
@@ -388,7 +389,7 @@ Public Class dcSagImpExp
 
                     End If
                     pos = pos + 3
-                Case "F" To "Fz"
+                Case "F" To "FR", "FT" To "Fz"
                     Dim lastPos As Integer = pos
                     ' The hole marker is stripped from the token. Whatever remains (as in
                     ' "F10" leaving "10") stays in place and is read by the nested call as the
@@ -454,8 +455,8 @@ Public Class dcSagImpExp
             con = Calcola(vals(1)) <> 0
         End If
 
-        ' A chord longer than the radius yields the plain midpoint rather than an arc point.
-        If Rad < GetPointsDistance(p1, p3) Then
+        ' A chord longer than twice the radius yields the plain midpoint rather than an arc point.
+        If Rad < GetPointsDistance(p1, p3) / 2 Then
             Return New dcPointF((p1.X + p3.X) * 0.5, (p1.Y + p3.Y) * 0.5, PointTypes.Point)
         End If
         Dim c1 As New Circle(p1, Rad)
@@ -688,27 +689,27 @@ Public Class dcTxtImpExp
                     Select Case t
 
                         Case "SN"
-                            el = dcPolyline.DeserializeFromString(layer, content, attsep)
+                            el = dcPolyline.DeserializeFromString(layer, content, rowsep)
                             If el IsNot Nothing Then
                                 CType(el, dcPolyline).IsForo = True
                             End If
                         Case "SP"
-                            el = dcPolyline.DeserializeFromString(layer, content, attsep)
+                            el = dcPolyline.DeserializeFromString(layer, content, rowsep)
                             If el IsNot Nothing Then
                                 CType(el, dcPolyline).IsForo = False
                             End If
                         Case "DF"
-                            el = dcFreeDimension.DeserializeFromString(layer, content, attsep)
+                            el = dcFreeDimension.DeserializeFromString(layer, content, rowsep)
                         Case "DV"
-                            el = dcHorVertDimention.DeserializeFromStringHorVert(layer, content, attsep, False)
+                            el = dcHorVertDimention.DeserializeFromStringHorVert(layer, content, rowsep, False)
                         Case "DH"
-                            el = dcHorVertDimention.DeserializeFromStringHorVert(layer, content, attsep, True)
+                            el = dcHorVertDimention.DeserializeFromStringHorVert(layer, content, rowsep, True)
                         Case "DL"
-                            el = dcLinearDimension.DeserializeFromString(layer, content, attsep)
+                            el = dcLinearDimension.DeserializeFromString(layer, content, rowsep)
                         Case "DR"
-                            el = dcReferenceDimension.DeserializeFromString(layer, content, attsep)
+                            el = dcReferenceDimension.DeserializeFromString(layer, content, rowsep)
                         Case "DA"
-                            el = dcAngularDimension.DeserializeFromString(layer, content, attsep)
+                            el = dcAngularDimension.DeserializeFromString(layer, content, rowsep)
                         Case Else
                             isValid = False
                     End Select
