@@ -150,7 +150,7 @@ Public Class ButtonEditingControl
    ''' sent again. Marking the key handled stops the button from also acting on it.
    ''' </summary>
    Private Sub btn_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles btn.KeyDown
-      If Me.IsInputKey(e.KeyCode) Then
+      If Me.IsInputKey(e.KeyData) Then
          e.Handled = True
       End If
    End Sub
