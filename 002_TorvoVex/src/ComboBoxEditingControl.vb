@@ -54,7 +54,7 @@ Public Class ComboBoxEditingControl
       Try
          Dim i As Integer
          ' Keys compare case-insensitively, so "ab" matches "AB", and the first match wins.
-         ' With no match the selection is left as it was and True is still returned.
+         ' With no match the selection is cleared and True is still returned.
          For i = 0 To Me.Items.Count - 1
             Dim cbi As ComboItem = CType(Me.Items(i), ComboItem)
             If cbi.Key.Equals(key, StringComparison.InvariantCultureIgnoreCase) Then
@@ -62,6 +62,9 @@ Public Class ComboBoxEditingControl
                Exit For
             End If
          Next
+         If i = Me.Items.Count Then
+            Me.SelectedIndex = -1
+         End If
          Return True
       Catch
          Me.SelectedIndex = -1
