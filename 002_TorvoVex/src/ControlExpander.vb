@@ -86,9 +86,12 @@ Public Class ControlExpander
     Private Property ControlToToggleVisible() As Boolean
         Get
             If ControlToToggle IsNot Nothing Then
-                ' Control.Visible reads False while any parent is hidden, so this can differ from
-                ' the value just set.
-                Return ControlToToggle.Visible
+                ' Control.Visible reads False while any parent is hidden. The control's own flag
+                ' cannot be read then, so the last value set here is used instead.
+                If ControlToToggle.Visible OrElse ControlToToggle.Parent Is Nothing OrElse ControlToToggle.Parent.Visible Then
+                    Return ControlToToggle.Visible
+                End If
+                Return mToggle
             Else
                 Return mToggle
             End If
