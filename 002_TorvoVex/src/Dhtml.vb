@@ -41,6 +41,11 @@ Public Class dHtml
 
 		mDisableNavigatingEvent = True
 		WebBrowser.Navigate("about:blank")
+		' Navigation is asynchronous, so the blank page is waited for. A browser with no engine
+		' stays Uninitialized and is not waited for.
+		Do While WebBrowser.ReadyState <> WebBrowserReadyState.Complete AndAlso WebBrowser.ReadyState <> WebBrowserReadyState.Uninitialized
+			Application.DoEvents()
+		Loop
         Dim d As HtmlDocument = WebBrowser.Document
 		d.OpenNew(False)
 		d.Write(html)
