@@ -249,6 +249,7 @@ Public Class ElasticPanel
         ' Any button, on any point of the panel's own surface, toggles the state. The header hit
         ' test is used only for hover. Repaint runs first so the pressed text colour shows.
         mMouseDown = True
+        Me.Focus()
         MyBase.OnMouseDown(e)
         Repaint()
         ExpandeCollapse()
@@ -458,6 +459,7 @@ Public Class ElasticPanel
         Me.MinimumSize = New Size(20, HEADERSIZE)
 
         Me.BackColor = Color.FromArgb(192, 192, 255)
+        SetStyle(ControlStyles.Selectable, True)
         Me.TabStop = True
 
         Me.Font = New Font("Tahoma", 10!, FontStyle.Bold)
