@@ -9,6 +9,7 @@ Public Class FrmTrads
 #Region " Private "
     Private mLanguagesDictionary As Dictionary(Of String, String)
     Private mOwner As System.Windows.Forms.IWin32Window
+    Private mHeader As Panel
 #End Region
 
 
@@ -50,6 +51,17 @@ Public Class FrmTrads
         Me.ZalsalinButtonOk.TabIndex = 0
 
         ' Cleared so a repeated call rebuilds the rows instead of adding more.
+        For i As Integer = pnlElems.Controls.Count - 1 To 0 Step -1
+            Dim old As Control = pnlElems.Controls(i)
+            Dim fonts As New List(Of Font)
+            For Each c As Control In old.Controls
+                If c.Font IsNot old.Font Then fonts.Add(c.Font)
+            Next
+            old.Dispose()
+            For Each f As Font In fonts
+                f.Dispose()
+            Next
+        Next
         pnlElems.Controls.Clear()
         Dim p As Panel
         ' The form height is 40 plus the rows, the 24 px heading row, Panel1 and 2, capped at 600.
@@ -122,6 +134,11 @@ Public Class FrmTrads
 
         p.Controls.Add(lb)
         Me.Height = h
+        If mHeader IsNot Nothing Then
+            Me.Controls.Remove(mHeader)
+            mHeader.Dispose()
+        End If
+        mHeader = p
         Me.Controls.Add(p)
         Dim ti As Integer = 0
         ' The first language has the highest index, so reversing gives tab order from the top
