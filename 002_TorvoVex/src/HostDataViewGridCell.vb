@@ -249,7 +249,7 @@ Public Class HostDataViewGridCell
                         End If
 
                         Dim bSel As Boolean = (cellState And System.Windows.Forms.DataGridViewElementStates.Selected) <> 0
-                        Dim state As CheckState = ZalsalinDataGridView.ParseCheckValue(Me.Value)
+                        Dim state As CheckState = ZalsalinDataGridView.ParseCheckValue(value)
 
                         '----
                         Dim needSetup As Boolean = False
