@@ -4,6 +4,7 @@ Public Class IntellisenseTextbox
     Public Sub New()
         DropDownStyle = ComboBoxStyle.DropDown
         AutoCompleteMode = AutoCompleteMode.Suggest
+        AutoCompleteSource = AutoCompleteSource.ListItems
     End Sub
 
     ''' <summary>
