@@ -47,8 +47,8 @@ Public Class PathSelector : Inherits BindableControl
     End Sub
 
     ''' <summary>
-    ''' On Error Resume Next ignores any failure here. If SetValue throws, the box still shows the
-    ''' chosen path.
+    ''' On Error Resume Next is used here. If SetValue throws, the error is shown and the box keeps
+    ''' the previous path.
     ''' </summary>
     Private Sub btnOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpen.Click
         On Error Resume Next
@@ -56,8 +56,13 @@ Public Class PathSelector : Inherits BindableControl
         ' Opens the dialog at the current path. Cancel leaves the value untouched.
         f.SelectedPath = Me.txValue.Text
         If f.ShowDialog(Me) = DialogResult.OK Then
-            txValue.Text = f.SelectedPath
-            Me.BindableItem.SetValue(Me.txValue.Text)
+            Err.Clear()
+            Me.BindableItem.SetValue(f.SelectedPath)
+            If Err.Number = 0 Then
+                txValue.Text = f.SelectedPath
+            Else
+                MessageBox.Show(Me, Err.Description)
+            End If
         End If
     End Sub
 
