@@ -72,7 +72,7 @@ Public Class TradTextBox
     End Property
 
     Private mFormForeColor As Color = Color.FromArgb(255, 46, 46, 46)
-    <System.ComponentModel.DefaultValue(GetType(Color), "192, 192, 255")> _
+    <System.ComponentModel.DefaultValue(GetType(Color), "46, 46, 46")> _
     Public Property FormForeColor() As Color
         Get
             Return mFormForeColor
@@ -445,6 +445,7 @@ Public Class TradTextBox
             Dim nextPoint = p
             nextPoint.X += txValue.Width
             nextPoint.Y -= btnLang.Height + 2
+            nextPoint = Me.ParentForm.PointToScreen(nextPoint)
 
             newForm.Location = Me.ParentForm.PointToScreen(p)
             ' If the top-left corner is outside the bounds, the dialog moves up by its own height.
@@ -460,6 +461,7 @@ Public Class TradTextBox
         End If
 
         newForm.ShowDialog(Me)
+        newForm.Dispose()
 
         ' Raised after every close of the dialog, whether or not anything changed.
         RaiseEvent ValueChanged(Me, EventArgs.Empty)
