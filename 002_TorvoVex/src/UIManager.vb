@@ -64,6 +64,8 @@ Public Class UIManager
     Public Property setSkin As Boolean = True
 
     Private Sub OnTranslateContextMenuStrip(item As ContextMenuStrip)
+        If mJustTranslated.ContainsKey(item) Then Return
+        mJustTranslated.Add(item, True)
         item.Text = Me.TranslateText(item.Text)
         For j As Integer = 0 To item.Items.Count - 1
             Me.OnTranslateToolStripItem(item.Items(j))
@@ -71,6 +73,8 @@ Public Class UIManager
     End Sub
 
     Private Sub OnTranslateMenuStrip(item As MenuStrip)
+        If mJustTranslated.ContainsKey(item) Then Return
+        mJustTranslated.Add(item, True)
         item.Text = Me.TranslateText(item.Text)
         For j As Integer = 0 To item.Items.Count - 1
             Me.OnTranslateToolStripItem(item.Items(j))
@@ -129,7 +133,7 @@ Public Class UIManager
             onoff.offText = Me.TranslateText(onoff.offText)
         ElseIf TypeOf ctrl Is UserControl Then
             ctrl.Text = Me.TranslateText(ctrl.Text)
-        ElseIf TypeOf ctrl Is Panel Then
+        ElseIf TypeOf ctrl Is Panel AndAlso Not TypeOf ctrl Is TabPage Then
             ctrl.Text = Me.TranslateText(ctrl.Text)
         ElseIf TypeOf ctrl Is SplitContainer Then
             ' Only the two panels are walked, then the method returns, so the container's own Text
