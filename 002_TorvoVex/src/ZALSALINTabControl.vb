@@ -161,7 +161,7 @@ Public Class ZALSALINTabControl
     End Sub
 
     Private mTabDrawMode As TabControlDrawModes = TabControlDrawModes.FlatRectTab
-    <System.ComponentModel.DefaultValue(1)> _
+    <System.ComponentModel.DefaultValue(TabControlDrawModes.FlatRectTab)> _
     Public Property TabDrawMode() As TabControlDrawModes
         Get
             Return mTabDrawMode
@@ -470,6 +470,7 @@ Public Class ZALSALINTabControl
         Dim c2 As Color = mTabPageBackColor
         brush = New LinearGradientBrush(rect, c1, c2, LinearGradientMode.Vertical)
         g.FillRectangle(brush, New Rectangle(0, 0, 1, rect.Height))
+        brush.Dispose()
         ' The 40-pixel gradient is sampled at row CInt(40 / 3) = 13, giving a colour about one
         ' third of the way from BackColor to the tab colour. It is used as the middle stop of the
         ' glass brush.
@@ -481,6 +482,7 @@ Public Class ZALSALINTabControl
         g.Clear(Color.Transparent)
         brush = New LinearGradientBrush(rect, c1, c2, LinearGradientMode.Vertical)
         g.FillRectangle(brush, New Rectangle(0, 0, 1, rect.Height))
+        brush.Dispose()
         mGlassGradientSelColor = bmp.GetPixel(0, CInt(bmp.Height / 3))
         g.Dispose()
         bmp.Dispose()
@@ -799,6 +801,7 @@ Public Class ZALSALINTabControl
                 End If
             End If
             br2.Dispose()
+            sf.Dispose()
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -984,6 +987,7 @@ Public Class ZALSALINTabControl
                 End If
             End If
             br2.Dispose()
+            sf.Dispose()
 
         Catch ex As Exception
             MsgBox(ex.Message)
