@@ -32,6 +32,7 @@ Public Class ZALSALINTrackBar
         ' Attiva i flag di stilw utilizzati per ridurre il tremolio.
         SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
+        SetStyle(ControlStyles.ResizeRedraw, True)
 
         ' TabStop lets the control take focus, so it can receive arrow keys and draw its focus
         ' rectangle.
