@@ -358,88 +358,92 @@ Partial Public Class ZalsalinButton
             ' (2,2,97,27).
             Dim innerRect As Rectangle = New Rectangle(rect.X, rect.Y, rect.Width + 1, rect.Height + 1)
             innerRect.Inflate(-2, -2)
-            ' An angle of 270 runs the gradient upward, so the top colour ends at the bottom. This
-            ' reverses the 90-degree fill of the other states.
-            fillBrush = New LinearGradientBrush(rect, colorTop, colorBottom, 270.0F)
+            If rect.Width > 0 AndAlso rect.Height > 0 Then
+                ' An angle of 270 runs the gradient upward, so the top colour ends at the bottom. This
+                ' reverses the 90-degree fill of the other states.
+                fillBrush = New LinearGradientBrush(rect, colorTop, colorBottom, 270.0F)
 
-            ' This brush fills the whole shape with the border colour, and the inner fill then
-            ' covers all but the band. The order of the two fills matters.
-            Dim outlinePen As New SolidBrush(mColor3)
-            If rad < 1 Then
-                pevent.Graphics.FillRectangle(outlinePen, rect)
-                pevent.Graphics.FillRectangle(fillBrush, innerRect)
-            Else
-                tmpPath = Me.GetRoundedPath(rect, rad)
-                pevent.Graphics.FillPath(outlinePen, tmpPath)
-                tmpPath.Dispose()
-                tmpPath = Me.GetRoundedPath(innerRect, rad)
-                pevent.Graphics.FillPath(fillBrush, tmpPath)
-                tmpPath.Dispose()
+                ' This brush fills the whole shape with the border colour, and the inner fill then
+                ' covers all but the band. The order of the two fills matters.
+                Dim outlinePen As New SolidBrush(mColor3)
+                If rad < 1 Then
+                    pevent.Graphics.FillRectangle(outlinePen, rect)
+                    pevent.Graphics.FillRectangle(fillBrush, innerRect)
+                Else
+                    tmpPath = Me.GetRoundedPath(rect, rad)
+                    pevent.Graphics.FillPath(outlinePen, tmpPath)
+                    tmpPath.Dispose()
+                    tmpPath = Me.GetRoundedPath(innerRect, rad)
+                    pevent.Graphics.FillPath(fillBrush, tmpPath)
+                    tmpPath.Dispose()
+                End If
+
+                outlinePen.Dispose()
+                pevent.Graphics.DrawString(Me.Text, Me.Font, pressedText, rect, CenterSF)
+                fillBrush.Dispose()
             End If
-
-            outlinePen.Dispose()
-            pevent.Graphics.DrawString(Me.Text, Me.Font, pressedText, rect, CenterSF)
             pressedText.Dispose()
-            fillBrush.Dispose()
         ElseIf mMouseEnter OrElse Focused Then
             disabledText = New SolidBrush(mColor4)
-            Dim fillBrush2 As LinearGradientBrush
-            fillBrush2 = New LinearGradientBrush(rect, colorTop, colorBottom, 90.0F)
+            If rect.Width > 0 AndAlso rect.Height > 0 Then
+                Dim fillBrush2 As LinearGradientBrush
+                fillBrush2 = New LinearGradientBrush(rect, colorTop, colorBottom, 90.0F)
 
-            Dim outlinePen As Pen
-            outlinePen = New Pen(mColor5, 2)
+                Dim outlinePen As Pen
+                outlinePen = New Pen(mColor5, 2)
 
-            ' Here radius is 0, so only the right and bottom edges are drawn, each at full length.
-            ' With rect (0,0,100,30), the right line is at x=100 from y=0 to 31, and the bottom
-            ' line is at y=30 from x=101 to 0.
-            If rad < 1 Then
-                pevent.Graphics.FillRectangle(fillBrush2, rect)
-                pevent.Graphics.DrawString(Me.Text, Me.Font, disabledText, rect, CenterSF)
+                ' Here radius is 0, so only the right and bottom edges are drawn, each at full length.
+                ' With rect (0,0,100,30), the right line is at x=100 from y=0 to 31, and the bottom
+                ' line is at y=30 from x=101 to 0.
+                If rad < 1 Then
+                    pevent.Graphics.FillRectangle(fillBrush2, rect)
+                    pevent.Graphics.DrawString(Me.Text, Me.Font, disabledText, rect, CenterSF)
 
-                Dim right As Integer = rect.X + rect.Width
-                Dim bottom As Integer = rect.Y + rect.Height
-                Dim right2 As Integer = right - rad
-                Dim bottom2 As Integer = bottom - rad
-                Dim x As Integer = rect.X + rad
-                Dim y As Integer = rect.Y + rad
-                Dim diameter As Integer = rad * 2
-                Dim x2 As Integer = right - diameter
-                Dim y2 As Integer = bottom - diameter
+                    Dim right As Integer = rect.X + rect.Width
+                    Dim bottom As Integer = rect.Y + rect.Height
+                    Dim right2 As Integer = right - rad
+                    Dim bottom2 As Integer = bottom - rad
+                    Dim x As Integer = rect.X + rad
+                    Dim y As Integer = rect.Y + rad
+                    Dim diameter As Integer = rad * 2
+                    Dim x2 As Integer = right - diameter
+                    Dim y2 As Integer = bottom - diameter
 
-                pevent.Graphics.DrawLine(outlinePen, right, y, right, bottom2 + 1)
-                pevent.Graphics.DrawLine(outlinePen, right2 + 1, bottom, x, bottom)
-            Else
-                tmpPath = Me.GetRoundedPath(rect, rad)
-                pevent.Graphics.FillPath(fillBrush2, tmpPath)
-                pevent.Graphics.DrawString(Me.Text, Me.Font, disabledText, rect, CenterSF)
-                tmpPath.Dispose()
-                ' Moving the origin up and left by 1 pulls the right and bottom border 1 pixel
-                ' inward, so it sits on the rounded fill. With rect (0,0,100,30) and radius 5, the
-                ' right line is at x=99 from y=4 to 25, and the arc's box starts at (89,19) with
-                ' size 10.
-                rect.X = rect.X - 1
-                rect.Y = rect.Y - 1
+                    pevent.Graphics.DrawLine(outlinePen, right, y, right, bottom2 + 1)
+                    pevent.Graphics.DrawLine(outlinePen, right2 + 1, bottom, x, bottom)
+                Else
+                    tmpPath = Me.GetRoundedPath(rect, rad)
+                    pevent.Graphics.FillPath(fillBrush2, tmpPath)
+                    pevent.Graphics.DrawString(Me.Text, Me.Font, disabledText, rect, CenterSF)
+                    tmpPath.Dispose()
+                    ' Moving the origin up and left by 1 pulls the right and bottom border 1 pixel
+                    ' inward, so it sits on the rounded fill. With rect (0,0,100,30) and radius 5, the
+                    ' right line is at x=99 from y=4 to 25, and the arc's box starts at (89,19) with
+                    ' size 10.
+                    rect.X = rect.X - 1
+                    rect.Y = rect.Y - 1
 
-                Dim right As Integer = rect.X + rect.Width
-                Dim bottom As Integer = rect.Y + rect.Height
-                Dim right2 As Integer = right - rad
-                Dim bottom2 As Integer = bottom - rad
-                Dim x As Integer = rect.X + rad
-                Dim y As Integer = rect.Y + rad
-                Dim diameter As Integer = rad * 2
-                Dim x2 As Integer = right - diameter
-                Dim y2 As Integer = bottom - diameter
+                    Dim right As Integer = rect.X + rect.Width
+                    Dim bottom As Integer = rect.Y + rect.Height
+                    Dim right2 As Integer = right - rad
+                    Dim bottom2 As Integer = bottom - rad
+                    Dim x As Integer = rect.X + rad
+                    Dim y As Integer = rect.Y + rad
+                    Dim diameter As Integer = rad * 2
+                    Dim x2 As Integer = right - diameter
+                    Dim y2 As Integer = bottom - diameter
 
-                pevent.Graphics.DrawLine(outlinePen, right, y, right, bottom2 + 1)
-                ' The arc from 0 to 90 degrees is the bottom-right quarter. It joins the right
-                ' line to the bottom line.
-                pevent.Graphics.DrawArc(outlinePen, x2, y2, diameter, diameter, 0, 90)
-                pevent.Graphics.DrawLine(outlinePen, right2 + 1, bottom, x, bottom)
-                tmpPath.Dispose()
+                    pevent.Graphics.DrawLine(outlinePen, right, y, right, bottom2 + 1)
+                    ' The arc from 0 to 90 degrees is the bottom-right quarter. It joins the right
+                    ' line to the bottom line.
+                    pevent.Graphics.DrawArc(outlinePen, x2, y2, diameter, diameter, 0, 90)
+                    pevent.Graphics.DrawLine(outlinePen, right2 + 1, bottom, x, bottom)
+                    tmpPath.Dispose()
+                End If
+
+                outlinePen.Dispose()
+                fillBrush2.Dispose()
             End If
-
-            outlinePen.Dispose()
-            fillBrush2.Dispose()
             disabledText.Dispose()
         Else
             If Me.Enabled Then
@@ -447,7 +451,7 @@ Partial Public Class ZalsalinButton
             Else
                 pressedText = New SolidBrush(disableForeColor)
             End If
-            ' Only this branch checks for a non-empty rect. When the margins use up the whole
+            ' Each branch checks for a non-empty rect. When the margins use up the whole
             ' size, neither text nor fill is drawn.
             If rect.Width > 0 AndAlso rect.Height > 0 Then
                 fillBrush = New LinearGradientBrush(rect, colorTop, colorBottom, 90.0F)
