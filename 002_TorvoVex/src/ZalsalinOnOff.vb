@@ -262,6 +262,7 @@ Public Class ZALSALINOnOff
         brush2.Dispose()
         foreBrush.Dispose()
         pen.Dispose()
+        fmt.Dispose()
 
     End Sub
 
@@ -274,6 +275,7 @@ Public Class ZALSALINOnOff
             Case Else
                 ' Shows the pressed color until any key is released.
                 mMouseKeyDown = True
+                Invalidate()
         End Select
 
         MyBase.OnKeyDown(kevent)
