@@ -225,15 +225,15 @@ Public Class Skin
       ElseIf TypeOf ctrl Is Label Then
          'gestisce i colori
          sLoader.setSkin(CType(ctrl, Label))
+      ElseIf TypeOf ctrl Is ContextMenuStrip Then
+         'gestisce i colori
+         sLoader.setSkin(CType(ctrl, ContextMenuStrip))
+         changeIcon(CType(ctrl, ToolStrip))
       ElseIf TypeOf ctrl Is ToolStrip Then
          'gestisce i colori
          sLoader.setSkin(CType(ctrl, ToolStrip))
          ' Colours are set first. Then every item's image is offered to the loader, including menu
          ' items down to their deepest sub-items.
-         changeIcon(CType(ctrl, ToolStrip))
-      ElseIf TypeOf ctrl Is ContextMenuStrip Then
-         'gestisce i colori
-         sLoader.setSkin(CType(ctrl, ContextMenuStrip))
          changeIcon(CType(ctrl, ToolStrip))
       ElseIf TypeOf ctrl Is CheckBox Then
          'gestisce i colori
