@@ -277,7 +277,8 @@ Public Class dcAngularDimension
         If (cr.Result = False) Then
             Dim LL As Line = New Line(Me.Point(0), Me.Point(3))
             d = LL.GetDistance(p)
-            If ((d / 2) ^ 2 < cc.PowTollerance) Then
+            If ((d / 2) ^ 2 < cc.PowTollerance) _
+                AndAlso Geometry.SegmentContains(Me.Point(0), Me.Point(3), p, Math.Sqrt(cc.PowTollerance)) Then
                 cr.sType = ContainsResult.SelType.Point
                 cr.Index1 = 3
                 cr.Index2 = -1

@@ -253,7 +253,8 @@ Public Class dcFreeDimension
             bestD = l.GetDistance(p)
             ' Halving the distance before squaring accepts twice the point radius. If
             ' PowTollerance is 25, a point hit needs distance under 5 and a body hit under 10.
-            If (bestD / 2) ^ 2 < cc.PowTollerance Then
+            If (bestD / 2) ^ 2 < cc.PowTollerance _
+                AndAlso Geometry.SegmentContains(Me.Point(0), Me.Point(1), p, Math.Sqrt(cc.PowTollerance)) Then
                 res.sType = ContainsResult.SelType.All
                 res.Index1 = -1
                 res.Index2 = -1
