@@ -209,6 +209,8 @@ Public Class dcAngularDimension
             ' point at index 3.
             pp2(i) = mPoint(i)
         Next
+        M0.Dispose()
+        M1.Dispose()
         mPoint = pp2
         Return True
     End Function
@@ -355,6 +357,7 @@ Public Class dcAngularDimension
             M0.TransformPoints(pp)
             mPoint(i).Point = pp(0)
         Next
+        M0.Dispose()
         Return True
     End Function
 

@@ -219,6 +219,8 @@ Public Class dcArc
             ' points in reverse order restores the original turning direction.
             mP(mPoint.Length - 1 - i) = mPoint(i)
         Next
+        m.Dispose()
+        m1.Dispose()
         mPoint = mP
         Return True
     End Function
@@ -363,6 +365,7 @@ Public Class dcArc
             m.TransformPoints(temp)
             Me.mPoint(i).Point = temp(0)
         Next
+        m.Dispose()
         Return True
     End Function
 

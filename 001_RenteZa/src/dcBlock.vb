@@ -241,6 +241,8 @@ Public Class dcBlock
             ' The point order is reversed. With the single anchor this leaves the order unchanged.
             v(mPoint.Length - 1 - i) = mPoint(i)
         Next
+        mt.Dispose()
+        mtr.Dispose()
         mPoint = v
         ' Child elements mirror themselves about the same p1 and p2, so the block and its contents
         ' stay aligned.
@@ -292,6 +294,7 @@ Public Class dcBlock
             mPoint(i).Point = pt(0)
         Next
 
+        mtr.Dispose()
         Dim lay As dcLayer
         For li As Integer = 0 To mLayers.Count - 1
             lay = mLayers(li)

@@ -188,6 +188,8 @@ Public Class dcLinearDimension
             mPoint(i).Point = p
             arr(i) = mPoint(i)
         Next
+        mr2.Dispose()
+        mrx.Dispose()
         mPoint = arr
         Return True
     End Function
@@ -359,6 +361,7 @@ Public Class dcLinearDimension
             mrx.TransformPoints(use)
             Me.mPoint(i).Point = use(0)
         Next
+        mrx.Dispose()
         Return True
     End Function
 
@@ -604,6 +607,8 @@ Public Class dcReferenceDimension
             mPoint(i).Point = p
             arr(i) = mPoint(i)
         Next
+        mr2.Dispose()
+        mrx.Dispose()
         mPoint = arr
         Return True
     End Function
@@ -715,6 +720,7 @@ Public Class dcReferenceDimension
             mrx.TransformPoints(use)
             Me.mPoint(i).Point = use(0)
         Next
+        mrx.Dispose()
         Return True
     End Function
 

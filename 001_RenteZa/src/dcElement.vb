@@ -137,6 +137,8 @@ Public Class dcGuideline
             ' becomes point 0.
             tmp(mPoint.Length - 1 - i) = mPoint(i)
         Next
+        mtr.Dispose()
+        mtr1.Dispose()
         mPoint = tmp
         Return True
     End Function
@@ -200,6 +202,7 @@ Public Class dcGuideline
             mtr.TransformPoints(ptms)
             mPoint(i).Point = ptms(0)
         Next
+        mtr.Dispose()
         Return True
     End Function
     Public Function moveTo(ByVal p As PointF) As Boolean

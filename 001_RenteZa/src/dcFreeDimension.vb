@@ -181,6 +181,8 @@ Public Class dcFreeDimension
             ' Stores the points in reverse, so after mirroring Point(0) is the former last point.
             t(mPoint.Length - 1 - i) = mPoint(i)
         Next
+        m.Dispose()
+        m2.Dispose()
         mPoint = t
         Return True
     End Function
@@ -321,6 +323,7 @@ Public Class dcFreeDimension
             m.TransformPoints(vArr)
             mPoint(i).Point = vArr(0)
         Next
+        m.Dispose()
         Return True
     End Function
 

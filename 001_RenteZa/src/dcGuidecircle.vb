@@ -160,6 +160,8 @@ Public Class dcGuidecircle
 
             pt00(i) = mPoint(i)
         Next
+        mt.Dispose()
+        mt2.Dispose()
         mPoint = pt00
         Return True
     End Function
@@ -289,6 +291,7 @@ Public Class dcGuidecircle
             mt.TransformPoints(pts)
             mPoint(i).Point = pts(0)
         Next
+        mt.Dispose()
         Return True
     End Function
     Function SetPoint(ByVal mc As SetPointContext, ByVal p As System.Drawing.PointF) As Boolean Implements IdcElement.SetPoint

@@ -309,6 +309,8 @@ Public Class dcNote
             ' The point order is reversed as well: points 0 and 2 swap places and point 1 stays.
             p1a(mPoint.Length() - 1 - i) = mPoint(i)
         Next
+        m1.Dispose()
+        m2.Dispose()
         mPoint = p1a
         Return True
     End Function
@@ -400,6 +402,7 @@ Public Class dcNote
         ' -(360deg - a) is the same turn as a. For a = 90deg this gives -270deg.
         m1.RotateAt(-(2.0! * Math.PI - radianti) / Math.PI * 180, New PointF())
         m1.TransformPoints(p1)
+        m1.Dispose()
         Return p1
     End Function
 
@@ -446,6 +449,7 @@ Public Class dcNote
             Dim radianti As Single = Geometry.GetAngleOfSegment(mPoint(0).Point, mPoint(1).Point)
             m1.RotateAt(-(2.0! * Math.PI - radianti) / Math.PI * 180, New PointF())
             m1.TransformPoints(p1)
+            m1.Dispose()
             mPoint(2).Point = p1(0)
         End If
         Return True
@@ -475,6 +479,7 @@ Public Class dcNote
             m1.TransformPoints(p1)   'trovo il nuovo punto trasformato
             mPoint(i).Point = p1(0)
         Next
+        m1.Dispose()
         Return True
     End Function
 

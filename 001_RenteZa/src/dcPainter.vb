@@ -878,6 +878,7 @@ Public Class dcPainter
                     Dim trf As Drawing2D.Matrix = g.Transform
                     ropt.RotateAt(aorig / Math.PI * 180, pc1)
                     trf.Multiply(ropt)
+                    ropt.Dispose()
                     g.Transform = trf
                     g.DrawString(strx, mFont, Brushes.Black, strrct, sf)
                     g.Transform = savet
@@ -983,6 +984,7 @@ Public Class dcPainter
             Dim trf As Drawing2D.Matrix = g.Transform
             ropt.RotateAt(angno / Math.PI * 180, pc1)
             trf.Multiply(ropt)
+            ropt.Dispose()
             g.Transform = trf
             g.DrawString(strx, mFont, Brushes.Black, pc1, sf)
             g.Transform = savet
@@ -1028,6 +1030,7 @@ Public Class dcPainter
         End If
 
         trf.Multiply(rotmt)
+        rotmt.Dispose()
         g.Transform = trf
         rect.Height = rect.Height * 2
         g.DrawString(tx, font, Brushes.Black, rect, sf)

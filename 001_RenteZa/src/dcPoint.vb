@@ -152,6 +152,8 @@ Public Class dcPoint
             ' Points are stored in reverse order. With one point the order is unchanged.
             mps(mPoint.Length - 1 - k) = mPoint(k)
         Next
+        m1.Dispose()
+        m2.Dispose()
         mPoint = mps
         Return True
     End Function
@@ -380,6 +382,7 @@ Public Class dcPoint
             m.TransformPoints(v)
             mPoint(i).Point = v(0)
         Next
+        m.Dispose()
         Return True
     End Function
 
