@@ -306,8 +306,8 @@ Public Class dcNote
             pi.X += centro.X
             pi.Y += centro.Y
             mPoint(i).Point = pi
-            ' The point order is reversed as well: points 0 and 2 swap places and point 1 stays.
-            p1a(mPoint.Length() - 1 - i) = mPoint(i)
+            ' The point order is kept, so each mirrored point keeps its role.
+            p1a(i) = mPoint(i)
         Next
         m1.Dispose()
         m2.Dispose()
