@@ -818,8 +818,9 @@ Public Class FrmCad
             If PropertyGridScript.SelectedObject IsNot Nothing Then
                 Dim scr As dcScript
                 scr = DirectCast(PropertyGridScript.SelectedObject, DcScriptWrapper).Element
-                Dim fr As New FrmEditScript
-                fr.ShowDialog(Me, scr)
+                Using fr As New FrmEditScript
+                    fr.ShowDialog(Me, scr)
+                End Using
                 ' Clearing the grid first makes it reread the script after the editor may have
                 ' changed it.
                 PropertyGridScript.SelectedObject = Nothing

@@ -420,7 +420,8 @@ removeP:
     End Sub
 
     Public Function EditDataText(ByVal dati As String, ByVal titolo As String) As String
-        Dim frm As New FrmEditText
-        Return frm.Attiva(Me, titolo, dati)
+        Using frm As New FrmEditText
+            Return frm.Attiva(Me, titolo, dati)
+        End Using
     End Function
 End Class
