@@ -55,6 +55,13 @@ Public Class DocumentTests
         Dim outer = pls.Single(Function(p) Not p.IsForo)
         Assert.Single(pls.Where(Function(p) p.IsForo))
         Assert.Contains(Enumerable.Range(0, outer.PointsCount), Function(i) outer.PointType(i) = PointTypes.Arc AndAlso outer.Point(i) = New PointF(50, 80))
+
+        ' An open outline of two points, which the editor accepts, opens again.
+        Assert.True(New dcCadImpExp().Export(Canvas("OP,0,0,100,0").Project, file))
+        Dim t = AnswerMessageBoxes()
+        Dim open = Polylines(New dcCadImpExp().Import(file))
+        t.Stop()
+        Assert.True(open.Single.isOpen)
     End Sub
 
     <Fact>
@@ -130,6 +137,9 @@ Public Class DocumentTests
         Dim kept = Canvas("500,500,600,500,600,600")
         Assert.True(kept.ImportGhostDXF(file))
         Assert.Single(Polylines(kept.Project))
+        ' Undo right after the import keeps the working shape.
+        kept.Undo()
+        Assert.Single(Polylines(kept.Project))
         Assert.True(kept.Project.Layers.Where(Function(l) l.Name.StartsWith("dxf_")).All(Function(l) l.Locked))
         kept.Project.CmdEngine.deleteLayerLocked()
         Assert.Empty(kept.Project.GetElemets.OfType(Of dcLine))
@@ -141,6 +151,14 @@ Public Class DocumentTests
         Dim cad = Canvas("0,0,50*2,0,100,50,0,50")
         Dim pl = Polylines(cad.Project).Single
         Assert.Contains(Enumerable.Range(0, pl.PointsCount), Function(i) pl.Point(i) = New PointF(100, 0))
+    End Sub
+
+    <Fact>
+    Public Sub CircleRoundedRectangleAndRadiusArcCommandsGiveOneShapeEach()
+        Assert.Single(Polylines(Canvas("C1,50,50,20").Project))
+        Assert.Equal(8, Polylines(Canvas("RT10,0,0,100,50").Project).Single.PointsCount)
+        ' A radius of 60 spans a chord of 100.
+        Assert.True(Polylines(Canvas("0,0,T60,100,0,100,80,0,80").Project).Single.HasArco)
     End Sub
 
     ''' <summary>

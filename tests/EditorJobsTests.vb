@@ -20,10 +20,14 @@ Public Class EditorJobsTests
             Assert.Single(pls.Where(Function(p) p.IsForo))
             Assert.True(pls.Single(Function(p) Not p.IsForo).HasArco)
         Next
+        Dim lay = cad.Project.getLayer0
+        lay.Elements.Add(New dcFreeDimension(New PointF(0, 0), New PointF(100, 0), lay))
         Dim txt As String = New dcTxtImpExp().Export(cad.Project)
-        Dim back = Polylines(New dcTxtImpExp().Import(txt))
+        Dim backDoc = New dcTxtImpExp().Import(txt)
+        Dim back = Polylines(backDoc)
         Assert.Equal(2, back.Count)
         Assert.Single(back.Where(Function(p) p.IsForo))
+        Assert.Single(backDoc.GetElemets.OfType(Of dcFreeDimension))
     End Sub
 
     <Fact>
@@ -80,6 +84,16 @@ Public Class EditorJobsTests
         Assert.Equal(-100.0F, pl.GetBounds.Left, 1)
         cad.Project.CmdEngine.Rotate(New PointF(0, 0), pl, CSng(Math.PI / 2))
         Assert.Equal(New SizeF(50, 100), Size.Round(pl.GetBounds.Size))
+        ' Mirroring the whole drawing keeps each point's role: the vertex of an angle, the centre
+        ' of a guide circle.
+        Dim lay = cad.Project.getLayer0
+        Dim angle As New dcAngularDimension(New PointF(0, 0), New PointF(50, 0), New PointF(0, 50), New PointF(20, 20), lay)
+        Dim circle As New dcGuidecircle(New PointF(10, 10), 5, lay)
+        lay.Elements.Add(angle)
+        lay.Elements.Add(circle)
+        cad.Project.CmdEngine.mirrorAll(New PointF(0, 0), New PointF(0, 1))
+        Assert.Equal(New Point(0, 0), Point.Round(angle.Point(0)))
+        Assert.Equal(New Point(-10, 10), Point.Round(circle.Center))
     End Sub
 
     <Fact>
