@@ -199,19 +199,19 @@ Public Class FrmCad
             ' The first matching TypeOf wins. If one of these types derives from another, the more
             ' specific one must stay above it.
             If TypeOf st Is dcPolyline Then
-                e.Graphics.DrawImage(ImageList24.Images(5), rimg)
+                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_SAGOMA), rimg)
             ElseIf TypeOf st Is dcGuideline Then
                 e.Graphics.DrawImage(ImageList24.Images(IDXIMG_GLINEA), rimg)
             ElseIf TypeOf st Is dcGuidecircle Then
-                e.Graphics.DrawImage(ImageList24.Images(0), rimg)
+                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_CERCHIO), rimg)
             ElseIf TypeOf st Is dcFreeDimension Then
-                e.Graphics.DrawImage(ImageList24.Images(2), rimg)
+                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_QTLIBERA), rimg)
             ElseIf TypeOf st Is dcLinearDimension Then
-                e.Graphics.DrawImage(ImageList24.Images(3), rimg)
+                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_QTLINEARE), rimg)
             ElseIf TypeOf st Is dcReferenceDimension Then
-                e.Graphics.DrawImage(ImageList24.Images(4), rimg)
+                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_QTRIF), rimg)
             ElseIf TypeOf st Is dcAngularDimension Then
-                e.Graphics.DrawImage(ImageList24.Images(9), rimg)
+                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_ANGOLARE), rimg)
             ElseIf TypeOf st Is dcPoint Then
                 e.Graphics.DrawImage(ImageList24.Images(IDXIMG_PUNTO), rimg)
             ElseIf TypeOf st Is dcLine Then
@@ -219,7 +219,7 @@ Public Class FrmCad
             ElseIf TypeOf st Is dcArc Then
                 e.Graphics.DrawImage(ImageList24.Images(IDXIMG_ARCO), rimg)
             ElseIf TypeOf st Is dcCircle Then
-                e.Graphics.DrawImage(ImageList24.Images(0), rimg)
+                e.Graphics.DrawImage(ImageList24.Images(IDXIMG_CERCHIO), rimg)
             End If
             rtx.X = rimg.Width + 1 + rimg.X
 
