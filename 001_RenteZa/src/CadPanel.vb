@@ -304,9 +304,9 @@ Partial Public Class CadPanel
 
     Friend Function CreateDxfDocument() As Object
         Try
-            Dim ZALSALINCtrlT As Type = System.Reflection.Assembly.LoadFile(IO.Path.Combine(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetAssembly(GetType(CadPanel)).Location), "netDxf.dll")).GetType("netDxf.DxfDocument", False)
-            If (ZALSALINCtrlT IsNot Nothing) Then
-                Return Activator.CreateInstance(ZALSALINCtrlT)
+            Dim dxfDocumentType As Type = System.Reflection.Assembly.LoadFile(IO.Path.Combine(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetAssembly(GetType(CadPanel)).Location), "netDxf.dll")).GetType("netDxf.DxfDocument", False)
+            If (dxfDocumentType IsNot Nothing) Then
+                Return Activator.CreateInstance(dxfDocumentType)
             End If
         Catch ex As Exception
 
