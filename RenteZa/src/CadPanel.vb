@@ -784,10 +784,9 @@ Partial Public Class CadPanel
         If Not mNoEntry Then
             ' Moves are dropped for 300 ms after the last mouse down and until the pointer leaves
             ' a 10-pixel box around its point, so a click with a little jitter does not start a
-            ' drag. The tick difference is taken modulo 2^32, so it holds across the tick count's
-            ' wrap. Once a move gets past both, mNoEntry stays set until the next mouse down or
+            ' drag. Once a move gets past both, mNoEntry stays set until the next mouse down or
             ' double click resets it.
-            If ((CLng(Environment.TickCount) - mMouseDownTime) And &HFFFFFFFFL) < 300 OrElse (Math.Abs(mMouseDownPos.X - e.Location.X) <= 10 AndAlso Math.Abs(mMouseDownPos.Y - e.Location.Y) <= 10) Then
+            If dcGlob.elapsedSince(mMouseDownTime) < 300 OrElse (Math.Abs(mMouseDownPos.X - e.Location.X) <= 10 AndAlso Math.Abs(mMouseDownPos.Y - e.Location.Y) <= 10) Then
                 Return
             End If
         End If

@@ -143,7 +143,7 @@ Public Class DialogPreExplorer
     Private Sub doClick(ByVal columnIndex As Integer, ByVal rowindex As Integer, ByVal dblclick As Boolean)
         ' After a folder opens, clicks are ignored for 300 ms so the rest of a double-click
         ' doesn't act on the new grid.
-        If mLastClick = -1 OrElse ((CLng(Environment.TickCount) - mLastClick) And &HFFFFFFFFL) >= 300 Then
+        If mLastClick = -1 OrElse dcGlob.elapsedSince(mLastClick) >= 300 Then
             If columnIndex >= 0 AndAlso rowindex >= 0 Then
                 Dim item As dcScriptExplorerItem = dg.Rows(rowindex).Cells(columnIndex).Tag
                 If Not item Is Nothing Then

@@ -21,6 +21,14 @@ Public Class dcGlob
   End Function
 
   ''' <summary>
+  ''' Milliseconds since tick, an earlier Environment.TickCount. The difference is taken modulo
+  ''' 2^32, so it holds across the tick count's wrap.
+  ''' </summary>
+  Public Shared Function elapsedSince(ByVal tick As Integer) As Long
+    Return (CLng(Environment.TickCount) - tick) And &HFFFFFFFFL
+  End Function
+
+  ''' <summary>
   ''' Caption and title are translated; the default value is shown as given.
   ''' </summary>
   Public Shared Function InputBox(ByVal caption As String, ByVal title As String, ByVal value As String) As String
