@@ -26,7 +26,10 @@ Public Class DocumentTests
             Assert.True(shapeOnly > 200)
             lay.Elements.Add(New dcGuideline(New PointF(-50, 25), New PointF(150, 25), lay))
             lay.Elements.Add(New dcLinearDimension(New PointF(0, 0), New PointF(100, 0), lay))
-            lay.Elements.Add(New dcPoint(New PointF(50, 25), String.Empty, lay))
+            Dim pt As New dcPoint(New PointF(50, 25), String.Empty, lay)
+            pt.Radius = 5
+            Assert.Equal(0.0F, pt.Radius)
+            lay.Elements.Add(pt)
             g.Clear(Color.White)
             cad.drawToGraphics(g, New RectangleF(0, 0, 400, 300))
             Assert.True(InkPixels(bmp) > shapeOnly + 100)
@@ -89,18 +92,33 @@ Public Class DocumentTests
         Dim arc = els.OfType(Of dcArc).Single
         Assert.InRange(arc.Point(1).X, 249.0F, 251.0F)
         Assert.InRange(arc.Point(1).Y, 74.0F, 76.0F)
+
+        ' An outline that starts on its arc point closes through that arc: one whose angles pass
+        ' zero and one whose angles do not.
+        Dim lay = cad.Project.getLayer0
+        For Each pts In {({New PointF(525, 50), New PointF(500, 100), New PointF(400, 100), New PointF(400, 0), New PointF(500, 0)}),
+                         ({New PointF(850, -25), New PointF(900, 0), New PointF(900, 50), New PointF(800, 50), New PointF(800, 0)})}
+            Dim pl As New dcPolyline(pts, lay)
+            Assert.True(pl.SetPointType(0, PointTypes.Arc))
+            lay.Elements.Add(pl)
+        Next
+        Assert.True(New dcDxfImpExp().Export(file, cad.Project, Nothing))
+        Dim mids = New dcDxfImpExp().Import(file, Nothing).GetElemets.OfType(Of dcArc).Select(Function(a) Point.Round(a.Point(1))).ToArray
+        Assert.Contains(New Point(525, 50), mids)
+        Assert.Contains(New Point(850, -25), mids)
     End Sub
 
     <Fact>
     Public Sub HandMadeDxfImportsIntoLockedLayers()
         Dim file As String = IO.Path.Combine(TempDir(), "in.dxf")
         Dim pairs As String() = {
-            "0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER", "0", "LAYER", "2", "A", "0", "ENDTAB", "0", "ENDSEC",
+            "0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER", "0", "LAYER", "2", "A", "0", "LAYER", "2", "B", "0", "ENDTAB", "0", "ENDSEC",
             "0", "SECTION", "2", "ENTITIES",
             "0", "LINE", "8", "A", "10", "0", "20", "0", "30", "0", "11", "10", "21", "0", "31", "0",
             "0", "ARC", "8", "A", "10", "0", "20", "0", "30", "0", "40", "10", "50", "0", "51", "90",
             "0", "CIRCLE", "8", "A", "10", "5", "20", "6", "30", "0", "40", "3",
             "0", "LWPOLYLINE", "8", "A", "90", "3", "70", "1", "10", "0", "20", "0", "10", "4", "20", "0", "10", "4", "20", "4",
+            "0", "LWPOLYLINE", "8", "B", "90", "2", "70", "1", "10", "0", "20", "0", "10", "0", "20", "10", "42", "1",
             "0", "LINE", "8", "NOTHERE", "10", "0", "20", "0", "30", "0", "11", "1", "21", "1", "31", "0",
             "0", "ENDSEC", "0", "EOF"}
         IO.File.WriteAllLines(file, pairs)
@@ -114,7 +132,10 @@ Public Class DocumentTests
         Dim cir = els.OfType(Of dcCircle).Single
         Assert.Equal(New PointF(5, 6), cir.Center)
         Assert.Equal(3.0F, cir.Radius, 3)
-        Assert.Equal(6, doc.GetElemets.Count)
+        Assert.Equal(6 + 2, doc.GetElemets.Count)
+        ' A closed polyline's last bulge curves its closing side: a half circle from (0,10) to (0,0).
+        Dim closing = doc.Layers.Single(Function(l) l.Name = "B").Elements.OfType(Of dcArc).Single
+        Assert.Equal(New Point(-5, 5), Point.Round(closing.Point(1)))
 
         ' A DXF circle survives a .jcad save and load as a circle, not a guide.
         Dim jc As String = IO.Path.Combine(TempDir(), "c.jcad")

@@ -52,7 +52,7 @@ Public Class dcDxfImpExp
                                 Dim angle As Single = arcGeom.EndAngle - arcGeom.StartAngle
                                 Dim angle1 As Single
                                 If angle < 0 Then
-                                    angle1 = (2 * Math.PI - angle) / 4
+                                    angle1 = (2 * Math.PI + angle) / 4
                                 Else
                                     angle1 = (angle) / 4
                                 End If
@@ -90,14 +90,13 @@ Public Class dcDxfImpExp
                         Dim angle As Single = arcGeom.EndAngle - arcGeom.StartAngle
                         Dim angle1 As Single
                         If angle < 0 Then
-                            angle1 = (2 * Math.PI - angle) / 4
+                            angle1 = (2 * Math.PI + angle) / 4
                         Else
                             angle1 = (angle) / 4
                         End If
                         If (Math.Abs(Math.Cos(angle1)) > 0.000001) Then
-                            ' Here the sign comes from the sign of the angle difference rather
-                            ' than from the arc direction.
-                            Prev.Bulge = -Math.Tan(angle1) * Math.Sign(angle)
+                            ' As in the loop, a counterclockwise arc gets a positive bulge.
+                            Prev.Bulge = Math.Tan(angle1) * IIf(arcGeom.ccw, 1, -1)
                         End If
                     End If
                     ' The first vertex is repeated at the end, so the ring also closes through its
@@ -352,12 +351,17 @@ Public Class dcDxfImpExp
                             tmp.IsAdded = True
                         End If
                     Next
-                    ' The closing segment is always a straight line, whatever bulge the last
-                    ' vertex holds.
+                    ' The closing segment runs from the last vertex back to the first, curved
+                    ' by the last vertex's bulge as in the loop.
                     If lw.IsClosed AndAlso lstPoints.Count > 1 Then
                         Dim p0 As PointF = New PointF(lstPoints(0).X, lstPoints(0).Y)
                         Dim p1 As PointF = New PointF(lstPoints(lstPoints.Count - 1).X, lstPoints(lstPoints.Count - 1).Y)
-                        tmp = New dcLine(p0, p1, l)
+                        Dim b As Single = bulgeLst(lstPoints.Count - 1) / 2
+                        If b = 0 Then
+                            tmp = New dcLine(p0, p1, l)
+                        Else
+                            tmp = New dcArc(p1, New PointF((p1.X + p0.X) / 2 + b * (p0.Y - p1.Y), (p1.Y + p0.Y) / 2 - b * (p0.X - p1.X)), p0, l)
+                        End If
                         tmp.Layer.Elements.Add(tmp)
                         tmp.IsAdded = True
                     End If
