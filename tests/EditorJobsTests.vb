@@ -107,6 +107,20 @@ Public Class EditorJobsTests
         Clipboard.SetText("!SAGOMA,0,0,30,0,30,30")
         Assert.True(cad.Project.CmdEngine.Paste())
         Assert.Contains(Polylines(cad.Project), Function(p) Rectangle.Round(p.GetBounds) = New Rectangle(10, 10, 30, 30))
+        ' A note is pasted with its title, border and picture.
+        Dim png As String = IO.Path.Combine(TempDir(), "n.png")
+        Using b As New Bitmap(8, 8)
+            b.Save(png, Imaging.ImageFormat.Png)
+        End Using
+        Dim lay = cad.Project.getLayer0
+        Dim note As New dcNote(New PointF(0, 0), New PointF(100, 0), New PointF(50, 100), png, "Titolo", "Testo", dcNote.BorderTypes.Dash, lay)
+        lay.Elements.Add(note)
+        cad.Project.CmdEngine.SelectElement(note)
+        cad.Project.CmdEngine.Copy()
+        Assert.True(cad.Project.CmdEngine.Paste())
+        Dim pasted = cad.Project.GetElemets.OfType(Of dcNote).Single(Function(n) n IsNot note)
+        Assert.Equal(note.SerializeToString(";").Split(";"c).Skip(6), pasted.SerializeToString(";").Split(";"c).Skip(6))
+        Assert.Equal(New Size(8, 8), pasted.Image.Size)
     End Sub
 
     <Fact>

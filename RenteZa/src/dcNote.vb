@@ -121,7 +121,10 @@ Public Class dcNote
             Try
                 'Solo dopo posso caricare l'immagine
                 Try
-                    Image = System.Drawing.Bitmap.FromStream(lettura)
+                    ' Copied, so the picture no longer needs the stream closed below.
+                    Using img As System.Drawing.Image = System.Drawing.Bitmap.FromStream(lettura)
+                        Image = New Bitmap(img)
+                    End Using
                 Catch ex As Exception
                     Image = Nothing
                     Return False
@@ -336,6 +339,11 @@ Public Class dcNote
             ' note.
             o.mPoint(i) = mPoint(i)
         Next
+        o.Title = Title
+        o.Border = Border
+        o.mFilename = mFilename
+        ' The copy gets its own picture, as openImage disposes the one it replaces.
+        If Image IsNot Nothing Then o.Image = New Bitmap(Image)
         o.Locked = Locked
         o.IsAdded = IsAdded
         Return o

@@ -56,13 +56,14 @@ Public Class dcPoint
         ser.write("PTYPE", CInt(mPointObjType))
         Return ser
     End Function
+    ''' <summary>
+    ''' A point has no rim point, so its radius is 0 and setting one changes nothing.
+    ''' </summary>
     Public Property Radius() As Single
         Get
-            Return Geometry.GetPointsDistance(mPoint(0).Point, mPoint(1).Point)
+            Return 0
         End Get
         Set(ByVal value As Single)
-            mPoint(1).Point = mPoint(0).Point
-            mPoint(1).Point.X += value
         End Set
     End Property
 
