@@ -13,7 +13,30 @@ Public Class TorvoVexTests
         Assert.Equal("0", grid.CellText(2, 9))
         Assert.Equal(CheckState.Checked, grid.CellChecked(2, 0))
         Assert.Equal("T,Nome,,Alias" & vbCrLf & "M,Lung,,,,,,a|b,0,100,1", rg.SalvaRegola(Nothing))
+
+        ' A rule typed into an empty row is saved with a store too, and the store keeps its data.
+        Dim store As New RuleStore
+        store.Add("gene_1", "g")
+        rg.Carica("T,Nome", store)
+        grid.CellText(2, 1) = "Altro"
+        Assert.Equal("T,Nome" & vbCrLf & ",Altro", rg.SalvaRegola(store))
+        Assert.Equal("g", store.var("GENE_1"))
     End Sub
+
+    ''' <summary>
+    ''' A rule store as a host hands it in: var reads a key, Add writes one.
+    ''' </summary>
+    Public Class RuleStore
+        Private ReadOnly mValues As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Public Function var(ByVal key As String) As String
+            Dim v As String = String.Empty
+            mValues.TryGetValue(key, v)
+            Return v
+        End Function
+        Public Sub Add(ByVal key As String, ByVal value As String)
+            mValues(key) = value
+        End Sub
+    End Class
 
     <Fact>
     Public Sub RuleGridListAndButtonCellsEditTheirValues()
@@ -69,6 +92,36 @@ Public Class TorvoVexTests
         DirectCast(dg.EditingControl, DateTimePicker).Value = New Date(2026, 3, 4)
         dg.EndEdit()
         Assert.Equal(New Date(2026, 3, 4), cell.Value)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub GridCellAddressFontsAndChecksUseTheExternalCell()
+        Dim f As New Form
+        Dim g As New ZalsalinDataGridView With {.Dock = DockStyle.Fill}
+        f.Controls.Add(g)
+        f.Show()
+        g.FormatString = "|A|B|C"
+        g.Rows = 3
+        Dim dg As DataGridView = g.Controls.Find("dg", True)(0)
+        ' Row and Col read and keep the external numbering, headers counted.
+        g.Col = 2
+        g.Row = 2
+        Assert.Same(g.GetCellAt(2, 2), dg.CurrentCell)
+        Assert.Equal(2, g.Row)
+        Assert.Equal(2, g.Col)
+        ' Each font setter works on a cell that has no font of its own.
+        g.CellFontBold(1, 1) = True
+        g.CellFontItalic(1, 2) = True
+        g.CellFontStrikethru(1, 3) = True
+        g.CellFontUnderline(2, 1) = True
+        g.CellFontName(2, 3) = g.Font.Name
+        g.CellFontSize(2, 3) = 20
+        Assert.True(g.CellFontBold(1, 1) AndAlso g.CellFontItalic(1, 2) AndAlso g.CellFontStrikethru(1, 3) AndAlso g.CellFontUnderline(2, 1))
+        Assert.Equal(20.0F, g.CellFontSize(2, 3))
+        ' A database null in a check cell reads as indeterminate.
+        g.GetCellAt(1, 1).Value = DBNull.Value
+        Assert.Equal(CheckState.Indeterminate, g.CellChecked(1, 1))
         f.Close()
     End Sub
 

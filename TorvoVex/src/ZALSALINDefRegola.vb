@@ -262,7 +262,7 @@ removeP:
                     If sb.Length > 0 Then sb.Append(vbCrLf)
                     sb.Append(txt)
                     txt = .Cell(ZalsalinDataGridView.CellPropertySettings.flexcpData, row, 11)
-                    If Not Reg Is Nothing AndAlso txt.Length > 0 Then
+                    If Not Reg Is Nothing AndAlso Len(txt) > 0 Then
                         Reg.Add("GENE_" & row, txt)
                     End If
                 End If

@@ -190,10 +190,9 @@ Public Class ZalsalinDataGridView
 
     Public Property Row As Integer
         Get
-            With dg.CurrentCellAddress
-                CCellAdr2Ex(.Y, .X)
-                Return .Y
-            End With
+            Dim r As Integer = dg.CurrentCellAddress.Y, c As Integer = dg.CurrentCellAddress.X
+            CCellAdr2Ex(r, c)
+            Return r
         End Get
         Set(ByVal value As Integer)
             ' The current column is kept. Both indices are in external numbering and are converted
@@ -235,10 +234,9 @@ Public Class ZalsalinDataGridView
 
     Public Property Col As Integer
         Get
-            With dg.CurrentCellAddress
-                CCellAdr2Ex(.Y, .X)
-                Return .X
-            End With
+            Dim r As Integer = dg.CurrentCellAddress.Y, c As Integer = dg.CurrentCellAddress.X
+            CCellAdr2Ex(r, c)
+            Return c
         End Get
         Set(ByVal value As Integer)
             ' Same rules as the Row setter with the roles swapped. With row headers visible, Col =
@@ -886,10 +884,11 @@ Public Class ZalsalinDataGridView
     ''' Reads a check state from any stored value. Integers 0 to 2 map straight to CheckState (0
     ''' Unchecked, 1 Checked, 2 Indeterminate), and other integers such as 5 or -1 give
     ''' Indeterminate. Sì, Vero, Yes and True give Checked; No, Falso and False give Unchecked,
-    ''' compared case-insensitively. Nothing and any other text give Indeterminate.
+    ''' compared case-insensitively. Nothing, a database null and any other text give
+    ''' Indeterminate.
     ''' </summary>
     Friend Shared Function ParseCheckValue(ByVal value As Object) As CheckState
-        If (value IsNot Nothing) Then
+        If (value IsNot Nothing) AndAlso Not IsDBNull(value) Then
             ' The conversion to text is late-bound. A boxed Boolean becomes "True" or "False" and
             ' a boxed CheckState becomes its number, both of which the checks below accept.
             Dim txt As String = value
@@ -988,6 +987,8 @@ Public Class ZalsalinDataGridView
             Dim cell = GetCellAt(row, col)
             If (cell IsNot Nothing) Then
                 Dim style = cell.Style
+                ' A cell without a font of its own starts from the one it shows.
+                If style.Font Is Nothing Then style.Font = cell.InheritedStyle.Font
                 ' The flag is added or subtracted only when the current state differs, so the
                 ' arithmetic never counts a flag twice or drives it negative. Example: Bold plus
                 ' Underline is 5; clearing Bold gives 4.
@@ -1017,6 +1018,7 @@ Public Class ZalsalinDataGridView
             Dim cell = GetCellAt(row, col)
             If (cell IsNot Nothing) Then
                 Dim style = cell.Style
+                If style.Font Is Nothing Then style.Font = cell.InheritedStyle.Font
                 ' Uses the same guarded flag arithmetic as CellFontBold.
                 If style.Font.Italic <> value Then
                     Dim fs As Integer = style.Font.Style
@@ -1044,6 +1046,7 @@ Public Class ZalsalinDataGridView
             Dim cell = GetCellAt(row, col)
             If (cell IsNot Nothing) Then
                 Dim style = cell.Style
+                If style.Font Is Nothing Then style.Font = cell.InheritedStyle.Font
                 style.Font = New Font(value, style.Font.Size, style.Font.Style)
                 cell.Style = style
             End If
@@ -1062,6 +1065,7 @@ Public Class ZalsalinDataGridView
             Dim cell = GetCellAt(row, col)
             If (cell IsNot Nothing) Then
                 Dim style = cell.Style
+                If style.Font Is Nothing Then style.Font = cell.InheritedStyle.Font
                 style.Font = New Font(style.Font.Name, value, style.Font.Style)
                 cell.Style = style
             End If
@@ -1080,6 +1084,7 @@ Public Class ZalsalinDataGridView
             Dim cell = GetCellAt(row, col)
             If (cell IsNot Nothing) Then
                 Dim style = cell.Style
+                If style.Font Is Nothing Then style.Font = cell.InheritedStyle.Font
                 ' Uses the same guarded flag arithmetic as CellFontBold.
                 If style.Font.Strikeout <> value Then
                     Dim fs As Integer = style.Font.Style
@@ -1107,6 +1112,7 @@ Public Class ZalsalinDataGridView
             Dim cell = GetCellAt(row, col)
             If (cell IsNot Nothing) Then
                 Dim style = cell.Style
+                If style.Font Is Nothing Then style.Font = cell.InheritedStyle.Font
                 ' Uses the same guarded flag arithmetic as CellFontBold.
                 If style.Font.Underline <> value Then
                     Dim fs As Integer = style.Font.Style
