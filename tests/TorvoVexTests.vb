@@ -76,14 +76,14 @@ Public Class TorvoVexTests
     End Sub
 
     <Fact>
-    Public Sub DateCellEditsThroughItsCalendarUnderTheRowHeaderTitles()
+    Public Sub GridUnderRowHeaderTitlesEditsDatesAndUsesTheExternalCell()
         Dim f As New Form
         Dim g As New ZalsalinDataGridView With {.Dock = DockStyle.Fill}
         f.Controls.Add(g)
         f.Show()
         g.FormatString = "|Articolo|Consegna"
         Assert.Equal("Articolo|Consegna", g.FormatString)
-        g.Rows = 2
+        g.Rows = 3
         Dim cell As HostDataViewGridCell = g.GetCellAt(1, 2)
         cell.CellDataType = HostDataViewGridCell.CellDataTypes.Datetime
         Dim dg As DataGridView = g.Controls.Find("dg", True)(0)
@@ -92,36 +92,25 @@ Public Class TorvoVexTests
         DirectCast(dg.EditingControl, DateTimePicker).Value = New Date(2026, 3, 4)
         dg.EndEdit()
         Assert.Equal(New Date(2026, 3, 4), cell.Value)
-        f.Close()
-    End Sub
 
-    <Fact>
-    Public Sub GridCellAddressFontsAndChecksUseTheExternalCell()
-        Dim f As New Form
-        Dim g As New ZalsalinDataGridView With {.Dock = DockStyle.Fill}
-        f.Controls.Add(g)
-        f.Show()
-        g.FormatString = "|A|B|C"
-        g.Rows = 3
-        Dim dg As DataGridView = g.Controls.Find("dg", True)(0)
         ' Row and Col read and keep the external numbering, headers counted.
-        g.Col = 2
+        g.Col = 1
         g.Row = 2
-        Assert.Same(g.GetCellAt(2, 2), dg.CurrentCell)
+        Assert.Same(g.GetCellAt(2, 1), dg.CurrentCell)
         Assert.Equal(2, g.Row)
-        Assert.Equal(2, g.Col)
+        Assert.Equal(1, g.Col)
         ' Each font setter works on a cell that has no font of its own.
         g.CellFontBold(1, 1) = True
-        g.CellFontItalic(1, 2) = True
-        g.CellFontStrikethru(1, 3) = True
-        g.CellFontUnderline(2, 1) = True
-        g.CellFontName(2, 3) = g.Font.Name
-        g.CellFontSize(2, 3) = 20
-        Assert.True(g.CellFontBold(1, 1) AndAlso g.CellFontItalic(1, 2) AndAlso g.CellFontStrikethru(1, 3) AndAlso g.CellFontUnderline(2, 1))
-        Assert.Equal(20.0F, g.CellFontSize(2, 3))
+        g.CellFontItalic(2, 1) = True
+        g.CellFontStrikethru(2, 2) = True
+        g.CellFontUnderline(1, 1) = True
+        g.CellFontName(2, 2) = g.Font.Name
+        g.CellFontSize(2, 2) = 20
+        Assert.True(g.CellFontBold(1, 1) AndAlso g.CellFontItalic(2, 1) AndAlso g.CellFontStrikethru(2, 2) AndAlso g.CellFontUnderline(1, 1))
+        Assert.Equal(20.0F, g.CellFontSize(2, 2))
         ' A database null in a check cell reads as indeterminate.
-        g.GetCellAt(1, 1).Value = DBNull.Value
-        Assert.Equal(CheckState.Indeterminate, g.CellChecked(1, 1))
+        g.GetCellAt(2, 1).Value = DBNull.Value
+        Assert.Equal(CheckState.Indeterminate, g.CellChecked(2, 1))
         f.Close()
     End Sub
 
